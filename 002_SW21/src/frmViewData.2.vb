@@ -1,0 +1,4 @@
+Partial Public Class frmViewData
+    Inherits System.Windows.Forms.Form
+
+End Class
