@@ -55,9 +55,43 @@ Partial Public Class RoChart
 		OnlineMode
 	End Enum
 
+	Public Enum eLegend
+		Unvisible
+		Top
+		Bottom
+		Left
+		Rigth
+	End Enum
+
+	Public Enum eDrawRectangle
+		INACTIVE
+		ACTIVE
+	End Enum
+
+	Public Enum eClickEvent
+		SelectGraph
+		AttachLabel
+	End Enum
+
 #End Region
 
 #Region "RoChart structures"
+	Public Delegate Sub RoChartExceptionEventHandler(ByVal Message As String, ByVal StackTrace As String)
+	Public Delegate Sub LabelChangedEventHandler()
+
+	Public Structure GraphStyle
+		Public Color As Color
+		Public LineStyle As C1.Win.C1Chart.LinePatternEnum
+		Public Thickness As Integer
+		Public Symbol As C1.Win.C1Chart.SymbolShapeEnum
+	End Structure
+
+	Public Structure LineStyle
+		Public Color As Color
+		Public Style As Drawing2D.DashStyle
+		Public Width As Integer
+	End Structure
+
 	''' <summary>
 	''' A default-initialised value leaves GraphStyle as Nothing, every flag False, the factors
 	''' and axis limits zero, and XAxisDescription at Automatic, its first member.

@@ -97,7 +97,7 @@ Public Class CL11View
         cbPortsCL11.Items.Clear()
         Dim ComPorts As New List(Of String)
 
-        For Each PortNummer In My.Computer.Ports.SerialPortNames
+        For Each PortNummer In IxlaVia.RS232.GetPortAdressses()
             ComPorts.Add(PortNummer)
         Next
         ' This is a string sort, so "COM10" comes before "COM2".

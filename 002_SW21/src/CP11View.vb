@@ -82,7 +82,7 @@ Public Class CP11View
 
         Dim Ports As List(Of String) = New List(Of String)()
 
-        For Each S In My.Computer.Ports.SerialPortNames
+        For Each S In IxlaVia.RS232.GetPortAdressses()
 
             Ports.Add(S)
         Next
@@ -387,7 +387,7 @@ Public Class CP11View
             sw.WriteLine()
             sw.WriteLine("[#2]")
             ' Unit "C" writes °C; any other unit writes °F.
-            sw.WriteLine(LNG("$209Temperatur") & " = " & IIf(_CP11_Settings.Unit = "C"c, "°C", "°F"))
+            sw.WriteLine(LNG("$209Temperatur") & " = " & IIf(_CP11_Settings.Unit = AscW("C"c), "°C", "°F"))
             sw.WriteLine(LNG("$207Alarm unten") & " = -.-")
             sw.WriteLine(LNG("$208Alarn oben") & " = -.-")
             sw.WriteLine()
@@ -440,7 +440,7 @@ Public Class CP11View
                 Line &= vbTab
                 ' With unit "C" the logged value is converted as Fahrenheit, e.g. 77 gives (77 -
                 ' 32) / 1.8 = 25.00.
-                Dim Temper As Single = CSng(IIf(_CP11_Settings.Unit = "C"c, (LogR.Temp - 32) / 1.8, LogR.Temp))
+                Dim Temper As Single = CSng(IIf(_CP11_Settings.Unit = AscW("C"c), (LogR.Temp - 32) / 1.8, LogR.Temp))
                 ' If Celsius Convert.
 
                 If Single.IsNaN(Temper) Then

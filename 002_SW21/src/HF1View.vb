@@ -48,7 +48,7 @@ Public Class HF1View
         Me.cbPortsHf1.Items.Clear()
 
         Dim sortedList As New List(Of String)
-        For Each s As String In My.Computer.Ports.SerialPortNames()
+        For Each s As String In IxlaVia.RS232.GetPortAdressses()
             sortedList.Add(s)
         Next
 

@@ -7,7 +7,23 @@ Public Class INI
     Shared Function ReadLanguageFile(ByVal language As String, ByVal chapter As String, ByVal index As String) As String
         Return Main.ReadLanguageFile(chapter, index)
     End Function
+
+    Shared Function ReadLanguageFile(ByVal Title As String, ByVal Number As String) As String
+        Return Main.ReadLanguageFile(Title, Number)
+    End Function
 End Class
+
+''' <summary>
+''' The viewer's settings read from SW21.ini.
+''' </summary>
+Public Structure strChartIniData
+    Public ChartData As RoChart.RoChart.tsChartStyle
+    Public ShowBackgroundImage As Boolean
+    Public ShowHeader As Boolean
+    Public ShowToolbar As Boolean
+    Public SelectedTab As Integer
+    Public ActEnergy As Single
+End Structure
 
 
 ''' <summary>

@@ -533,10 +533,10 @@ Partial Public Class frmViewData
     End Sub
 
     Private Sub mnuNextRange_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNextRange.Click
-        Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.Forward)
+        Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.RIGHT)
     End Sub
     Private Sub mnuPreviousRange_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPreviousRange.Click
-        Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.Backward)
+        Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.LEFT)
     End Sub
 
     Private Sub mnuView_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuView.Popup

@@ -631,7 +631,7 @@ Partial Public Class frmViewData
                 Me.tbbPointer.Pushed = True
                 Me.tbbLupe.Pushed = False
                 Me.tbbShowRoller.Pushed = False
-                Me.Chart1.Util = RoChart.RoChart.eUtil.Pointer
+                Me.Chart1.Util = RoChart.RoChart.eUtil.Selector
                 AskToSaveCurrentFile = True
                 Dim FileName As String
                 For Each FileName In OpenFileDialog1.FileNames

@@ -144,7 +144,7 @@ Partial Public Class frmViewData
             If e.Button.Pushed = True Then
                 tbbLupe.Pushed = False
                 tbbShowRoller.Pushed = False
-                Chart1.Util = RoChart.RoChart.eUtil.tsPointer
+                Chart1.Util = RoChart.RoChart.eUtil.Selector
             Else
                 tbbPointer.Pushed = True
             End If
@@ -154,10 +154,10 @@ Partial Public Class frmViewData
             If e.Button.Pushed = True Then
                 tbbPointer.Pushed = False
                 tbbLupe.Pushed = False
-                Chart1.Util = RoChart.RoChart.eUtil.tsMoving
+                Chart1.Util = RoChart.RoChart.eUtil.Roller
             Else
                 tbbPointer.Pushed = True
-                Chart1.Util = RoChart.RoChart.eUtil.tsPointer
+                Chart1.Util = RoChart.RoChart.eUtil.Selector
             End If
         End If
 
@@ -165,10 +165,10 @@ Partial Public Class frmViewData
             If e.Button.Pushed = True Then
                 tbbPointer.Pushed = False
                 tbbShowRoller.Pushed = False
-                Chart1.Util = RoChart.RoChart.eUtil.tsZoom
+                Chart1.Util = RoChart.RoChart.eUtil.Magnifier
             Else
                 tbbPointer.Pushed = True
-                Chart1.Util = RoChart.RoChart.eUtil.tsPointer
+                Chart1.Util = RoChart.RoChart.eUtil.Selector
             End If
         End If
 
@@ -193,10 +193,10 @@ Partial Public Class frmViewData
         ' The scroll buttons have no effect until the chart reports a previous view.
         If Chart1.PreviousViewCount > 0 Then
             If e.Button.Tag = "tbbScrollLeft" Then
-                Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.tsLeft)
+                Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.LEFT)
             End If
             If e.Button.Tag = "tbbScrollRight" Then
-                Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.tsRight)
+                Chart1.ScrollArea(RoChart.RoChart.eScrollDirection.RIGHT)
             End If
         End If
     End Sub

@@ -309,7 +309,7 @@ Partial Public Class frmViewData
                 ' AlertEnable follows the " -.-" test on the low limit. ShowAlert stays off until
                 ' the user turns the alarm zone on.
                 GraphSettings.AlertEnable = showGraph(0)
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_SHOW
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Visible
                 GraphSettings.ShowAlert = False
                 GraphSettings.YAxis = 0
                 ' The series in both chart groups together are capped at 24, which is six tables
@@ -322,7 +322,7 @@ Partial Public Class frmViewData
                 End If
                 Chart1.AddGraph(GraphSettings, lbTime, mValues1)
             Else
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_EXCLUSIVE_HIDE
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Unvisible
                 Chart1.AddGraph(GraphSettings, lbValue1, lvValue)
             End If
 
@@ -333,7 +333,7 @@ Partial Public Class frmViewData
                 GraphSettings.AlertLow = h(2)
                 GraphSettings.AlertHigh = h(3)
                 GraphSettings.AlertEnable = showGraph(1)
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_SHOW
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Visible
                 GraphSettings.ShowAlert = False
                 GraphSettings.YAxis = 0
                 If Me.Chart1.ChartGroups.Group0.ChartData.SeriesList.Count + Me.Chart1.ChartGroups.Group1.ChartData.SeriesList.Count >= 24 Then
@@ -342,7 +342,7 @@ Partial Public Class frmViewData
                 End If
                 Chart1.AddGraph(GraphSettings, lbTime, mValues2)
             Else
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_EXCLUSIVE_HIDE
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Unvisible
                 Chart1.AddGraph(GraphSettings, lbValue1, lvValue)
             End If
 
@@ -353,7 +353,7 @@ Partial Public Class frmViewData
                 GraphSettings.AlertLow = h(4)
                 GraphSettings.AlertHigh = h(5)
                 GraphSettings.AlertEnable = showGraph(2)
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_SHOW
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Visible
                 GraphSettings.ShowAlert = False
                 ' Channel 3 is the only one drawn on the second Y axis; the others use axis 0.
                 GraphSettings.YAxis = 1
@@ -363,7 +363,7 @@ Partial Public Class frmViewData
                 End If
                 Chart1.AddGraph(GraphSettings, lbTime, mValues3)
             Else
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_EXCLUSIVE_HIDE
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Unvisible
                 Chart1.AddGraph(GraphSettings, lbValue1, lvValue)
             End If
 
@@ -375,7 +375,7 @@ Partial Public Class frmViewData
                 GraphSettings.AlertLow = h(6)
                 GraphSettings.AlertHigh = h(7)
                 GraphSettings.AlertEnable = showGraph(3)
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_SHOW
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Visible
                 GraphSettings.ShowAlert = False
                 GraphSettings.YAxis = 0
                 If Me.Chart1.ChartGroups.Group0.ChartData.SeriesList.Count + Me.Chart1.ChartGroups.Group1.ChartData.SeriesList.Count >= 24 Then
@@ -384,7 +384,7 @@ Partial Public Class frmViewData
                 End If
                 Chart1.AddGraph(GraphSettings, lbTime, mValues4)
             Else
-                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.VS_EXCLUSIVE_HIDE
+                GraphSettings.VisibleState = RoChart.GraphSettings.eVisibleState.Unvisible
                 Chart1.AddGraph(GraphSettings, lbValue1, lvValue)
             End If
             ' Runs only after all four slots are added, so the zoom range covers the new series.
@@ -422,7 +422,7 @@ Partial Public Class frmViewData
             LanguageData.txtShowRoller = INI.ReadLanguageFile(IniFile.Languagefile, "[form.frmViewData]", "001010")
             LanguageData.txtLabelOrientation = INI.ReadLanguageFile(IniFile.Languagefile, "[form.frmViewData]", "001011")
 
-            Chart1 = New RoChart.RoChart(RoChart.RoChart.eWorkingMode.WORKINGMODE_CHART, IniFile.StrViewData.ChartData, LanguageData)
+            Chart1 = New RoChart.RoChart(RoChart.RoChart.eWorkingMode.Standalone, IniFile.StrViewData.ChartData, LanguageData)
             tpChart.Controls.Add(Chart1)
             Chart1.Dock = DockStyle.Fill
             Chart1.Refresh()
@@ -466,11 +466,11 @@ Partial Public Class frmViewData
 
             ' At most one legend entry is checked, the one that matches the saved position. An
             ' unknown value leaves all of them unchecked.
-            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.CL_NONE Then mnuLegendHide.Checked = True
-            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.CL_TOP Then mnuLegendTop.Checked = True
-            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.CL_BOTTOM Then mnuLegendBottom.Checked = True
-            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.CL_LEFT Then mnuLegendLeft.Checked = True
-            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.CL_RIGHT Then mnuLegendRight.Checked = True
+            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.Unvisible Then mnuLegendHide.Checked = True
+            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.Top Then mnuLegendTop.Checked = True
+            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.Bottom Then mnuLegendBottom.Checked = True
+            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.Left Then mnuLegendLeft.Checked = True
+            If IniFile.StrViewData.ChartData.ShowLegend = RoChart.RoChart.eLegend.Rigth Then mnuLegendRight.Checked = True
 
             mnuFile.Text = INI.ReadLanguageFile(IniFile.Languagefile, "[form.frmViewData]", "000100")
             mnuAddTable.Text = INI.ReadLanguageFile(IniFile.Languagefile, "[form.frmViewData]", "000105")

@@ -98,7 +98,12 @@ Public Class RS232
     Public Shared Function GetPortAdressses() As String()
         Dim result As String()
         Try
-            result = SerialPort.GetPortNames()
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono opens "COM3" relative to the working folder: the ports are the COMn links there.
+                result = IO.Directory.GetFileSystemEntries(Application.StartupPath, "COM*").Select(Function(f) IO.Path.GetFileName(f)).Where(Function(n) IsNumeric(n.Substring(3))).ToArray()
+            Else
+                result = SerialPort.GetPortNames()
+            End If
         Catch Ex As Exception
             Communication.ExceptionHandling(Ex.Message, Ex.StackTrace)
         End Try

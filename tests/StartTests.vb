@@ -1,0 +1,65 @@
+Imports System.Reflection
+
+''' <summary>Start of the program: SW21.ini, the language file and the main window.</summary>
+<Collection("SW21")>
+Public Class StartTests
+
+    <Fact>
+    Public Sub MainWindowStartsTranslated()
+        Using frm As New SW21.frmAzDevices()
+            frm.Show()
+            Application.DoEvents()
+            Assert.Equal("File", frm.DateiToolStripMenuItem.Text)
+            Assert.Equal("Open", frm.ÖffnenToolStripMenuItem.Text)
+            Assert.Equal({"CP11", "CL11", "HF1"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IniFileReadsGraphSectionsInOrderAndChartValues()
+        SW21.IniFile.ReadIniFile()
+        Dim Data = SW21.IniFile.StrViewData
+        Assert.Equal(24, Data.ChartData.GraphStyle.Length)
+        Assert.Equal(Color.Blue.ToArgb, Data.ChartData.GraphStyle(0).Color.ToArgb)
+        Assert.Equal(2, Data.ChartData.GraphStyle(3).Thickness)
+        Assert.Equal(Color.Tomato.ToArgb, Data.ChartData.GraphStyle(23).Color.ToArgb)
+        Assert.Equal(Drawing2D.DashStyle.Dash, Data.ChartData.RectangleStyle.Style)
+        Assert.Equal(83.0F, Data.ActEnergy)
+        Assert.Equal(0.5F, Data.ChartData.ScrollFactor)
+        Assert.Equal(RoChart.RoChart.eLegend.Rigth, Data.ChartData.ShowLegend)
+        Assert.True(Data.ShowToolbar)
+    End Sub
+
+    <Fact>
+    Public Sub IniFileMissingThrows()
+        Dim Ini As String = IO.Path.Combine(Application.StartupPath, "SW21.ini")
+        IO.File.Move(Ini, Ini & ".away")
+        Try
+            Assert.Throws(Of ApplicationException)(Sub() SW21.IniFile.ReadIniFile())
+        Finally
+            IO.File.Move(Ini & ".away", Ini)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReadLanguageFileRules()
+        Dim Data As FieldInfo = GetType(SW21.Main).GetField("LanguageData", BindingFlags.NonPublic Or BindingFlags.Static)
+        Data.SetValue(Nothing, Nothing)
+        Using Boxes As New Dialogs()
+            Assert.Equal("?", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000300"))
+        End Using
+        SW21.Main.ReadLanguageFromResources()
+        Assert.Equal("File", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000300"))
+        Assert.Equal("Chart", SW21.Main.ReadLanguageFile("[form.frmViewData]", "000600"))
+        Assert.Equal("CO2 = PPM", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000212"))
+        Assert.Equal("   ", SW21.Main.ReadLanguageFile("[form.AzDevice]", "999999"))
+    End Sub
+
+    <Fact>
+    Public Sub RoValReadsCommaAndLeadingNumber()
+        Assert.Equal(1.5F, SW21.var.RoVal("1,5"))
+        Assert.Equal(12.5F, SW21.var.RoVal("12.5 mm"))
+        Assert.Equal(0F, SW21.var.RoVal(Nothing))
+    End Sub
+
+End Class
