@@ -317,7 +317,8 @@ Public Class Axis
         If Not Visible Then Return
         If Kind = 2 AndAlso Chart.ChartGroups(1).ChartData.SeriesList.Count = 0 Then Return
         Dim lo = Min, hi = Max
-        Dim st = If(Kind = 0, (hi - lo) / 5, StepOf(lo, hi))
+        Dim st = StepOf(lo, hi)
+        If Kind = 0 Then st = (hi - lo) / Math.Max(1, Math.Floor(r.Width / (gr.MeasureString(Annotation(lo), font).Width + 20)))
         If st <= 0 Then Return
         Using br As New SolidBrush(ForeColor), grid As New Pen(GridMajor.Color)
             Dim v = If(Kind = 0, lo, Math.Ceiling(lo / st) * st)
