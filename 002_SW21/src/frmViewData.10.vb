@@ -90,7 +90,7 @@ Partial Public Class frmViewData
             '
             '   Statistik Aeq. Exposure Time
             '
-            ReDim Preserve Text(TextCount)
+            ReDim Preserve Text(TextCount - 1)
 
             Dim ExposureCount(2) As Integer
             Dim Expo_First(2), Expo_Last(2) As DateTime
@@ -285,7 +285,7 @@ Partial Public Class frmViewData
                 NotesText.Dock = DockStyle.Fill
                 NotesText.ScrollBars = ScrollBars.Vertical
 
-                NotesText.Lines = NotesTextLines
+                If NotesTextLines IsNot Nothing Then NotesText.Lines = NotesTextLines
 
                 NotesTab = New TabPage(INI.ReadLanguageFile(IniFile.Languagefile, "[form.frmViewData]", "000215"))
                 NotesTab.Tag = "NOTE-TAB"

@@ -116,7 +116,6 @@ Partial Public Class frmViewData
         '
         Me.mnuAddTable.Index = 0
         Me.mnuAddTable.Text = "$Tabelle hinzufügen"
-        Me.mnuAddTable.Visible = False
         '
         'mnuSave
         '
@@ -225,7 +224,6 @@ Partial Public Class frmViewData
         '
         Me.mnuShowToolbar.Index = 8
         Me.mnuShowToolbar.Text = "xToolbar"
-        Me.mnuShowToolbar.Visible = False
         '
         'mnuNotes
         '
@@ -237,7 +235,6 @@ Partial Public Class frmViewData
         Me.mnuChart.Index = 2
         Me.mnuChart.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuLegend, Me.mnuYAxis, Me.mnuScaleManual})
         Me.mnuChart.Text = "xChart"
-        Me.mnuChart.Visible = False
         '
         'mnuLegend
         '
@@ -291,7 +288,6 @@ Partial Public Class frmViewData
         Me.mnuData.Index = 0
         Me.mnuData.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuReduce, Me.mnuCombine})
         Me.mnuData.Text = "$Daten zusammenfassen"
-        Me.mnuData.Visible = False
         '
         'mnuReduce
         '
@@ -308,7 +304,6 @@ Partial Public Class frmViewData
         Me.mnuSynch.Index = 1
         Me.mnuSynch.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuSynchFirst, Me.mnuSynchHour, Me.mnuSynchDay, Me.mnuSynchWeek, Me.mnuSynchMonth, Me.mnuSynchYear, Me.MenuItem3, Me.mnuSynchReset})
         Me.mnuSynch.Text = "$Graphen Synchronisieren"
-        Me.mnuSynch.Visible = False
         '
         'mnuSynchFirst
         '
@@ -394,7 +389,6 @@ Partial Public Class frmViewData
         Me.mnuHelp.Index = 4
         Me.mnuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelpIndex, Me.MenuItem1, Me.mnuInfo})
         Me.mnuHelp.Text = "xHilfe"
-        Me.mnuHelp.Visible = False
         '
         'mnuHelpIndex
         '

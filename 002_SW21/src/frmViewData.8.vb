@@ -209,11 +209,15 @@ Partial Public Class frmViewData
         End Try
     End Sub
     Private Sub mnuInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInfo.Click
+        Dim dlg As New SplashScreen1
+        dlg.Show()
     End Sub
 
     Private Sub mnuHelpIndex_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpIndex.Click
         Try
-
+            ' Opens the manual as the main window's Help does.
+            Dim lang() As String = IO.Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
+            If lang.Length > 0 Then Process.Start(lang(0))
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
 
