@@ -16,10 +16,12 @@ Public Module TestData
 
     Public Function Invoke(Target As Object, Name As String, ParamArray Args() As Object) As Object
         Dim t As Type = Target.GetType()
-        Do Until t.GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly) IsNot Nothing
+        Do
+            Dim m = t.GetMethods(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly).
+                FirstOrDefault(Function(x) x.Name = Name AndAlso x.GetParameters().Length = Args.Length)
+            If m IsNot Nothing Then Return m.Invoke(Target, Args)
             t = t.BaseType
         Loop
-        Return t.GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly).Invoke(Target, Args)
     End Function
 
     Public Sub LoadProgramFiles()

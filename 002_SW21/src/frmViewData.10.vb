@@ -359,7 +359,7 @@ Partial Public Class frmViewData
                     ' in order and numbered as they go.
                     If LastTS > TS Then
                         ' Wenn neuer TS grösser als letzter gesamt TS -> alles kopieren
-                        For Each item As ListViewItem In lwDataTables(i).Items
+                        For Each item As ListViewItem In lwDataTables(i).Items.Cast(Of ListViewItem).ToArray()
                             lwDataTables(i).Items.Remove(item)
                             item.Text = idxRow
                             idxRow += 1
@@ -375,7 +375,7 @@ Partial Public Class frmViewData
                         Next
                         ' idx is raised before each insert, so the file's rows stay in their own
                         ' order directly after the row that was found.
-                        For Each item As ListViewItem In lwDataTables(i).Items
+                        For Each item As ListViewItem In lwDataTables(i).Items.Cast(Of ListViewItem).ToArray()
                             idx += 1
                             lwDataTables(i).Items.Remove(item)
                             lwDataTables(0).Items.Insert(idx, item)
@@ -386,7 +386,7 @@ Partial Public Class frmViewData
                 ' Indexe neu vergeben
                 lwDataTables(0).BeginUpdate()
                 idxRow = 1
-                For Each item As ListViewItem In lwDataTables(0).Items
+                For Each item As ListViewItem In lwDataTables(0).Items.Cast(Of ListViewItem).ToArray()
                     TS = CDate(item.SubItems(1).Text & " " & item.SubItems(2).Text)
                     ' Combine passes MinValue to MaxValue, so it drops nothing. Reduce keeps only
                     ' rows inside the chart range and renumbers them 1, 2, 3 without gaps.

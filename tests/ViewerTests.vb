@@ -1,0 +1,199 @@
+Imports C1.Win.C1Chart
+
+''' <summary>The viewer (frmViewData) as File ▸ Open creates it, on files the program writes.</summary>
+<Collection("SW21")>
+Public Class ViewerTests
+
+    Private Shared ReadOnly Start As Date = #3/1/2026 8:00:00 AM#
+
+    Private Shared Function Menu(frm As SW21.frmViewData, Name As String) As MenuItem
+        Return DirectCast(frm.GetType().GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), MenuItem)
+    End Function
+
+    Private Shared Function Table(frm As SW21.frmViewData, Index As Integer) As ListView
+        Return DirectCast(Field(frm, "lwDataTables"), ListView())(Index)
+    End Function
+
+    ''' <summary>Sets the limits of a channel block ("[#1]" …) in a written file.</summary>
+    Private Shared Sub SetLimits(Path As String, Block As String, Low As String, High As String)
+        Dim Lines = IO.File.ReadAllLines(Path, Text.Encoding.Default)
+        Dim i = Array.IndexOf(Lines, Block)
+        Lines(i + 2) = "Alarm low = " & Low
+        Lines(i + 3) = "Alarm high = " & High
+        IO.File.WriteAllLines(Path, Lines, Text.Encoding.Default)
+    End Sub
+
+    <Fact>
+    Public Sub ShowsFileWithLimitCellsRedAndChart()
+        Dim Path = WriteCp11File("show.XLS", Start, 24, GapAt:=4)
+        SetLimits(Path, "[#1]", "42", "60")
+        Using frm = OpenViewer(Path)
+            Assert.Equal({"Chart", Path}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Dim Rows = Table(frm, 0)
+            Assert.Equal(24, Rows.Items.Count)
+            Assert.Equal({"1", "03/01/2026", "08:00:00", "40.00", "25.00", "500"}, Rows.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray())
+            Dim Red = Rows.Items.Cast(Of ListViewItem).Where(Function(r) r.SubItems(3).BackColor.ToArgb = Color.Red.ToArgb).Select(Function(r) r.SubItems(3).Text).ToArray()
+            Assert.Equal({"40.00", "41.00", "42.00", "--.-", "60.00", "61.00", "62.00", "63.00"}, Red)
+            Assert.Contains("Test room", DirectCast(Field(frm, "txtDataHeader"), TextBox())(0).Text)
+            Dim Humidity = ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(0)
+            Assert.Equal(Start.AddHours(23), Date.FromOADate(Humidity.X(23)))
+            Assert.Equal(Single.MaxValue, CSng(Humidity.Y(4)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddTablesStopsAtTwentyFourSeries()
+        Using Boxes As New Dialogs()
+            Using frm = OpenViewer(WriteCp11File("add0.XLS", Start, 5))
+                For i = 1 To 6
+                    frm.ShowTextFile(WriteCp11File("add" & i & ".XLS", Start.AddDays(i), 5))
+                Next
+                Dim Chart = ChartOf(frm)
+                Assert.Equal(24, Chart.ChartGroups.Group0.ChartData.SeriesList.Count + Chart.ChartGroups.Group1.ChartData.SeriesList.Count)
+                Assert.Equal({"At most 24 tables can be shown!"}, Boxes.Texts)
+                Menu(frm, "mnuAddTable").PerformClick()
+                Assert.Equal(2, Boxes.Texts.Count)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveRoundTripsTablesNotesAndLabels()
+        Dim Path = WriteCp11File("save1.XLS", Start, 10)
+        Using frm = OpenViewer(Path)
+            frm.ShowTextFile(WriteCp11File("save2.XLS", Start.AddDays(1), 8))
+            Menu(frm, "mnuNotes").PerformClick()
+            DirectCast(Field(frm, "NotesText"), TextBox).Text = "checked by A" & vbCrLf & "second line"
+            ChartOf(frm).ReadLabels({"Index=1", "Orientation=3", "Text=peak", "XPos=" & Format(Start.AddHours(2), ""), "YPos=520.000"})
+            Menu(frm, "mnuSave").PerformClick()
+            Assert.False(CBool(Field(frm, "AskToSaveCurrentFile")))
+        End Using
+        Using frm = OpenViewer(Path)
+            Assert.Equal({"Chart", "/tmp/save1.XLS", "/tmp/save2.XLS", "Notes"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Assert.Equal({10, 8}, {Table(frm, 0).Items.Count, Table(frm, 1).Items.Count})
+            Assert.Equal("checked by A" & vbCrLf & "second line", DirectCast(Field(frm, "NotesText"), TextBox).Text.TrimEnd())
+            Dim Lbl = ChartOf(frm).ChartLabels(0)
+            Assert.Equal({"peak", "1", "0"}, {Lbl.Text, CStr(Lbl.AttachMethodData.GroupIndex), CStr(Lbl.AttachMethodData.SeriesIndex)})
+            Assert.Equal(LabelCompassEnum.SouthEast, Lbl.Compass)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloseAsksToSaveWhenChanged()
+        Using frm = OpenViewer(WriteCp11File("close.XLS", Start, 5))
+            Menu(frm, "mnuNotes").PerformClick()
+            Using Boxes As New Dialogs(DialogResult.Cancel)
+                Menu(frm, "mnuClose").PerformClick()
+                Assert.Equal({"The data has changed. Save it?"}, Boxes.Texts)
+            End Using
+            Assert.True(frm.Visible)
+            Using Boxes As New Dialogs(DialogResult.No)
+                Menu(frm, "mnuClose").PerformClick()
+            End Using
+            Assert.True(frm.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ViewMenusRangeToolbarAndNotes()
+        Using frm = OpenViewer(WriteCp11File("view.XLS", Start, 72))
+            Dim X = ChartOf(frm).ChartArea.AxisX
+            Menu(frm, "mnuShowDay").PerformClick()
+            Assert.Equal(Start.AddDays(1), Date.FromOADate(X.Max))
+            Menu(frm, "mnuNextRange").PerformClick()
+            Assert.Equal(Start.AddHours(12), Date.FromOADate(X.Min))
+            Menu(frm, "mnuPreviousView").PerformClick()
+            Assert.Equal(Start, Date.FromOADate(X.Min))
+            Menu(frm, "mnuDefaultView").PerformClick()
+            Assert.Equal(Start.AddHours(71), Date.FromOADate(X.Max))
+            Menu(frm, "mnuShowToolbar").PerformClick()
+            Assert.False(frm.ToolBar1.Visible)
+            Menu(frm, "mnuNotes").PerformClick()
+            DirectCast(Field(frm, "NotesText"), TextBox).Text = "kept"
+            Menu(frm, "mnuNotes").PerformClick()
+            Assert.Equal(2, frm.TabControl1.TabCount)
+            Menu(frm, "mnuNotes").PerformClick()
+            Assert.Equal("kept", DirectCast(Field(frm, "NotesText"), TextBox).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChartMenusLegendSecondAxisAndManualScale()
+        Using frm = OpenViewer(WriteCp11File("chart.XLS", Start, 24))
+            Dim Chart = ChartOf(frm)
+            Menu(frm, "mnuLegendTop").PerformClick()
+            Assert.Equal(CompassEnum.North, Chart.Legend.Compass)
+            Menu(frm, "mnuLegendHide").PerformClick()
+            Assert.False(Chart.Legend.Visible)
+            Menu(frm, "mnuYAxis").PerformClick()
+            Assert.False(Chart.ChartArea.AxisY2.Visible)
+            Menu(frm, "mnuScaleManual").PerformClick()
+            Assert.True(DirectCast(Field(Chart, "_txtScaleY2Min"), TextBox).Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CombineAndReduceMergeTables()
+        Using frm = OpenViewer(WriteCp11File("late.XLS", Start.AddHours(5), 4))
+            frm.ShowTextFile(WriteCp11File("early.XLS", Start, 3))
+            frm.ShowTextFile(WriteCp11File("last.XLS", Start.AddDays(1), 2))
+            Menu(frm, "mnuCombine").PerformClick()
+            Dim Rows = Table(frm, 0).Items.Cast(Of ListViewItem)
+            Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8", "9"}, Rows.Select(Function(r) r.Text).ToArray())
+            Assert.Equal({"08:00:00", "09:00:00", "10:00:00", "13:00:00", "14:00:00", "15:00:00", "16:00:00", "08:00:00", "09:00:00"}, Rows.Select(Function(r) r.SubItems(2).Text).ToArray())
+            Assert.Equal({"Chart", "Combined -All-"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+        End Using
+        Using frm = OpenViewer(WriteCp11File("r1.XLS", Start, 48))
+            frm.ShowTextFile(WriteCp11File("r2.XLS", Start.AddDays(3), 5))
+            Menu(frm, "mnuShowDay").PerformClick()
+            Menu(frm, "mnuReduce").PerformClick()
+            Assert.Equal(25, Table(frm, 0).Items.Count)
+            Assert.Equal("25", Table(frm, 0).Items(24).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SynchroniseMenuAndReset()
+        Using frm = OpenViewer(WriteCp11File("s1.XLS", Start, 5))
+            frm.ShowTextFile(WriteCp11File("s2.XLS", Start.AddDays(2).AddHours(3), 5))
+            Dim Second = ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(2)
+            Menu(frm, "mnuSynchHour").PerformClick()
+            Assert.Equal(Start, Date.FromOADate(Second.X(0)))
+            Menu(frm, "mnuSynchReset").PerformClick()
+            Assert.Equal(Start.AddDays(2).AddHours(3), Date.FromOADate(Second.X(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsTotalAndPerFile()
+        Dim Path = WriteCp11File("stat.XLS", Start, 10)
+        SetLimits(Path, "[#1]", "-.-", "47")
+        Using frm = OpenViewer(Path)
+            Dim Stat = Menu(frm, "mnuStatistik")
+            Invoke(Stat, "OnPopup", EventArgs.Empty)
+            Assert.Equal({"Total", Path}, Stat.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
+            Stat.MenuItems(0).PerformClick()
+            Dim Text = DirectCast(Field(frm, "StatisticText"), TextBox).Text
+            Assert.Contains("Mean: 44.500", Text)
+            Assert.Contains("Std. dev.: 3.028", Text)
+            Assert.Contains("MKT: 25.000", Text)
+            Assert.Contains("Alarm periods: 3", Text)
+            Assert.Contains("Alarm count: 3", Text)
+            Stat.MenuItems(1).PerformClick()
+            Text = DirectCast(Field(frm, "StatisticText"), TextBox).Text
+            Assert.Contains("Device: Test room", Text)
+            Assert.Contains("Maximum: 49", Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpInfoShowsAboutBox()
+        Using frm = OpenViewer(WriteCp11File("help.XLS", Start, 5))
+            Menu(frm, "mnuInfo").PerformClick()
+            Dim About = Application.OpenForms.OfType(Of SW21.SplashScreen1).Single()
+            Assert.Contains(SW21.Main.AppVersion, About.lblVersion.Text)
+            About.Close()
+        End Using
+    End Sub
+
+End Class
