@@ -54,6 +54,26 @@ Public Module TestData
         Return Path
     End Function
 
+    ''' <summary>Writes a CL11 file (four channels) of Count hourly records with CL11View's writers.</summary>
+    Public Function WriteCl11File(Name As String, Start As Date, Count As Integer) As String
+        LoadProgramFiles()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), Name)
+        Dim View As New SW21.CL11View()
+        Dim Secs As Integer = CInt((Start - #1/1/2000#).TotalSeconds)
+        SetField(View, "_Cp11_Description", "Store")
+        SetField(View, "_CP11_Version", "2.00")
+        SetField(View, "_CP11_Settings", New SW21.IxlaVia.CL11.LoggSettings(New Byte() {0, 0, 0, 0, 0, &HE, &H10, 0, CByte(Count), &H43}))
+        View.GenerateHeader(Path)
+        Dim Records As New List(Of SW21.IxlaVia.CL11.LoggEntry)
+        For i As Integer = 0 To Count - 1
+            Dim t As Integer = Secs + 3600 * i
+            Records.Add(New SW21.IxlaVia.CL11.LoggEntry(New Byte() {CByte(t >> 24), CByte((t >> 16) And 255), CByte((t >> 8) And 255), CByte(t And 255),
+                3, 2, 1, CByte(144 + i), 2, &H8A, 1, CByte(i)}))
+        Next
+        View.GenerateDataCL11(Path, Records)
+        Return Path
+    End Function
+
     ''' <summary>The viewer as File ▸ Open creates it, shown, with its chart.</summary>
     Public Function OpenViewer(Path As String) As SW21.frmViewData
         Dim frm As New SW21.frmViewData(Path)

@@ -20,32 +20,31 @@ Partial Public Class frmViewData
     ''' </summary>
     Private Function CalculateStatistik(ByVal First As DateTime, ByVal Last As DateTime) As tsStatistik
         Try
-            Dim MittelwertSumme(2) As Double
-            Dim MKTSumme(2) As Double
+            Dim MittelwertSumme(3) As Double
+            Dim MKTSumme(3) As Double
             Dim i As Integer, j As Integer
             Dim dt As DateTime
-            Dim StdAbweichungSumme(2) As Double
+            Dim StdAbweichungSumme(3) As Double
             Dim statistic As tsStatistik
 
-            ReDim statistic.MaxTime(2)
-            ReDim statistic.MaxValue(2)
-            ReDim statistic.MinTime(2)
-            ReDim statistic.MinValue(2)
-            ReDim statistic.Mittelwert(2)
-            ReDim statistic.StdAbweichung(2)
-            ReDim statistic.Length(2)
-            ReDim statistic.MKT(2)
+            ReDim statistic.MaxTime(3)
+            ReDim statistic.MaxValue(3)
+            ReDim statistic.MinTime(3)
+            ReDim statistic.MinValue(3)
+            ReDim statistic.Mittelwert(3)
+            ReDim statistic.StdAbweichung(3)
+            ReDim statistic.Length(3)
+            ReDim statistic.MKT(3)
 
             ' These sentinels make the first valid value replace both min and max. If a channel
             ' has no valid value in the range, they stay as they are and the times keep their
             ' default DateTime.
-            For i = 0 To 2
+            For i = 0 To 3
                 statistic.MaxValue(i) = Single.MinValue
                 statistic.MinValue(i) = Single.MaxValue
             Next
-            ' All tables feed the same three channel slots, with column j going to slot j - 3. A
-            ' fourth value column would index past the arrays; the Catch below would then log it
-            ' and return Nothing.
+            ' All tables feed the same four channel slots (CL11 has four), with column j going to
+            ' slot j - 3.
             For i = 0 To lwDataTables.Length - 1
                 Dim Item As ListViewItem
                 For Each Item In lwDataTables(i).Items
@@ -209,7 +208,7 @@ Partial Public Class frmViewData
                 End If
             End If
 
-            If Table.Columns.Count = 6 Then
+            If Table.Columns.Count >= 6 Then
                 ReDim Preserve StatistikArr(27)
                 StatistikArr(21) = ""
                 StatistikArr(22) = Table.Columns(5).Text
