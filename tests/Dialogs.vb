@@ -10,6 +10,8 @@ Public Class Dialogs
     Private WithEvents Tmr As New Timer With {.Interval = 100}
     Private ReadOnly Answers As Queue(Of DialogResult)
     Public ReadOnly Texts As New List(Of String)
+    ''' <summary>Called for every other open form; answers it when it returns True.</summary>
+    Public Answer As Func(Of Form, Boolean)
 
     Public Sub New(ParamArray Answers() As DialogResult)
         Me.Answers = New Queue(Of DialogResult)(Answers)
@@ -21,6 +23,8 @@ Public Class Dialogs
             If f.GetType().Name = "MessageBoxForm" Then
                 Texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+            ElseIf Answer IsNot Nothing AndAlso f.Modal AndAlso Answer(f) Then
+                Answer = Nothing
             End If
         Next
     End Sub

@@ -187,6 +187,27 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub ScaleXAxisDialogSetsRange()
+        Using frm = OpenViewer(WriteCp11File("scalex.XLS", Start, 48))
+            Using Boxes As New Dialogs()
+                Boxes.Answer = Function(f)
+                                   Dim Dlg = DirectCast(f, SW21.frmScaleXAxis)
+                                   Assert.Equal("Scale X axis", Dlg.Text)
+                                   Dlg.DateMin.Value = Start.AddDays(1)
+                                   Dlg.TimeMin.Value = Start.Date.AddHours(6)
+                                   Dlg.DateMax.Value = Start.AddDays(1)
+                                   Dlg.TimeMax.Value = Start.Date.AddHours(5)
+                                   Dlg.btOK.PerformClick()
+                                   Return True
+                               End Function
+                Menu(frm, "mnuScaleX").PerformClick()
+            End Using
+            Dim X = ChartOf(frm).ChartArea.AxisX
+            Assert.Equal({Start.Date.AddDays(1).AddHours(6), Start.Date.AddDays(2).AddHours(6)}, {Date.FromOADate(X.Min), Date.FromOADate(X.Max)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HelpInfoShowsAboutBox()
         Using frm = OpenViewer(WriteCp11File("help.XLS", Start, 5))
             Menu(frm, "mnuInfo").PerformClick()
