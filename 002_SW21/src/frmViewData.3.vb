@@ -669,6 +669,7 @@ Partial Public Class frmViewData
     ''' </summary>
     Private Sub PrintChart()
         Dim pd As New System.Drawing.Printing.PrintDocument
+        AddHandler pd.PrintPage, AddressOf pd_ScalePage
         Dim PrintDialog1 As New PrintDialog
         Dim nrTable As Integer = 1
         Try

@@ -10,6 +10,7 @@ Partial Public Class frmViewData
     Private Sub PrintText(ShowDialog As Boolean, TabTag As String)
         Try
             Dim pd As New System.Drawing.Printing.PrintDocument
+            AddHandler pd.PrintPage, AddressOf pd_ScalePage
             Me.printFont = New System.Drawing.Font("Arial", 10)
 
             Dim print_dlg As New PrintDialog
@@ -385,10 +386,19 @@ Partial Public Class frmViewData
 
     End Sub
 
+    ''' <summary>
+    ''' Runs first on every printed page. Mono's printer graphics place coordinates in points while the
+    ''' page and margin bounds are in hundredths of an inch, so the page is scaled to match them.
+    ''' </summary>
+    Private Sub pd_ScalePage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then ev.Graphics.ScaleTransform(0.72F, 0.72F)
+    End Sub
+
     Private Sub PrintTable()
 
         Try
             Dim pd As New System.Drawing.Printing.PrintDocument
+            AddHandler pd.PrintPage, AddressOf pd_ScalePage
             Me.printFont = New System.Drawing.Font("Arial", 10)
             Dim print_dlg As New PrintDialog
             print_dlg.Document = pd
