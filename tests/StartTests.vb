@@ -16,6 +16,37 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub LanguageSwitchExitAndAbout()
+        Dim German = IO.Path.Combine(Application.StartupPath, "Deutsch.txt")
+        IO.File.WriteAllText(German, IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "English.txt")).Replace("000300=File", "000300=Datei"))
+        Try
+            Using frm As New SW21.frmAzDevices()
+                frm.Show()
+                Application.DoEvents()
+                frm.LanguageToolStripMenuItem.ShowDropDown()
+                Dim Items = frm.LanguageToolStripMenuItem.DropDownItems.Cast(Of ToolStripMenuItem).ToList()
+                Assert.Equal({"Deutsch", "English"}, Items.Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
+                Assert.True(Items.Single(Function(i) i.Text = "English").Checked)
+                Items.Single(Function(i) i.Text = "Deutsch").PerformClick()
+                Assert.Equal("Datei", frm.DateiToolStripMenuItem.Text)
+                Assert.Equal("Deutsch", SW21.My.Settings.Language)
+                frm.LanguageToolStripMenuItem.ShowDropDown()
+                frm.LanguageToolStripMenuItem.DropDownItems.Cast(Of ToolStripMenuItem).Single(Function(i) i.Text = "English").PerformClick()
+                Assert.Equal("File", frm.DateiToolStripMenuItem.Text)
+                frm.AboutToolStripMenuItem.PerformClick()
+                Dim About = Application.OpenForms.OfType(Of SW21.SplashScreen1).First()
+                Assert.Equal(SW21.Main.AppVersion, About.lblVersion.Text)
+                About.Close()
+                frm.Left = 123
+                frm.BeendenToolStripMenuItem.PerformClick()
+                Assert.Equal(123, SW21.My.Settings.FormXPos)
+            End Using
+        Finally
+            IO.File.Delete(German)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub IniFileReadsGraphSectionsInOrderAndChartValues()
         SW21.IniFile.ReadIniFile()
         Dim Data = SW21.IniFile.StrViewData
