@@ -201,7 +201,8 @@ Public Class frmAzDevices
             ' Takes the first match only. If no manual is found, nothing happens.
             Dim lang() As String = Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
             If lang.Length > 0 Then
-                Process.Start(lang(0))
+                ' Mono starts no viewer for a document itself; on Linux the desktop's opener does.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & lang(0).Replace("\", "/") & """") Else Process.Start(lang(0))
             End If
 
         Catch ex As Exception

@@ -217,7 +217,9 @@ Partial Public Class frmViewData
         Try
             ' Opens the manual as the main window's Help does.
             Dim lang() As String = IO.Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
-            If lang.Length > 0 Then Process.Start(lang(0))
+            If lang.Length > 0 Then
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & lang(0).Replace("\", "/") & """") Else Process.Start(lang(0))
+            End If
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
 
