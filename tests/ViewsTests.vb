@@ -33,7 +33,7 @@ Public Class ViewsTests
     End Sub
 
     <Fact>
-    Public Sub Cp11ClockUpdatesOnlyOnYes()
+    Public Sub Cp11ClockOnlyOnYesAndIntervalClamped()
         Dim View = Shown(Of SW21.CP11View)()
         View.cbPortsCP11.SelectedIndex = View.cbPortsCP11.FindStringExact("COM13")
         Invoke(View, "LinkLabel1_LinkClicked", View, Nothing)
@@ -47,6 +47,10 @@ Public Class ViewsTests
             Invoke(View, "llUpdateTime_LinkClicked", View, Nothing)
         End Using
         Assert.InRange(Dev.ReadClock(), Now.AddSeconds(-5), Now.AddSeconds(5))
+        View.dtpInterval.Value = #1/1/2000 6:00:00 AM#
+        Assert.Equal(#1/1/2000 4:59:59 AM#, View.dtpInterval.Value)
+        Invoke(View, "llSetInterval_LinkClicked", View, Nothing)
+        Assert.Equal(17999, CInt(Dev.ReadLoggSettings().Interval.TotalSeconds))
         View.FindForm().Close()
     End Sub
 
