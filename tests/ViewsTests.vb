@@ -74,6 +74,20 @@ Public Class ViewsTests
     End Sub
 
     <Fact>
+    Public Sub DeviceNotFoundTranslatedAndDriverLinkCloses()
+        LoadProgramFiles()
+        Dim frm As New SW21.frmDeviceNotFound()
+        frm.Show()
+        Application.DoEvents()
+        Assert.Contains("Device not found", frm.Controls.Cast(Of Control).Select(Function(c) c.Text))
+        Using Boxes As New Dialogs()
+            Invoke(frm, "LinkLabel1_LinkClicked", frm, Nothing)
+            Assert.Equal({"The USB driver installation starts now."}, Boxes.Texts)
+        End Using
+        Assert.True(frm.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub Hf1ReadAndWriteSettings()
         Dim View = Shown(Of SW21.HF1View)()
         View.cbPortsHf1.SelectedIndex = 0
