@@ -142,11 +142,18 @@ Public Class RoChartTests
             Invoke(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal("Door open", Chart.ChartLabels(0).Text)
             Items = Popup(Chart)
+            Items(9).PerformClick()
+            Dim Co2 = Chart.ChartGroups.Group1, px, py As Integer
+            Co2.DataCoordToCoord(Co2.ChartData.SeriesList(0).X(10), Co2.ChartData.SeriesList(0).Y(10), px, py)
+            Mouse(Chart, "OnMouseDown", MouseButtons.Left, px, py + 2)
+            Assert.Equal({1, 0}, {Chart.ChartLabels(0).AttachMethodData.GroupIndex, Chart.ChartLabels(0).AttachMethodData.SeriesIndex})
+            Assert.Equal(600.0, Chart.ChartLabels(0).AttachMethodData.Y)
+            Items = Popup(Chart)
             Items(12).MenuItems(4).PerformClick()
             Assert.Equal(LabelCompassEnum.South, Chart.ChartLabels(0).Compass)
             Items(11).PerformClick()
             Assert.Equal(0, Chart.ChartLabels.LabelsCollection.Count)
-            Assert.Equal(4, Changes)
+            Assert.Equal(5, Changes)
         End Using
     End Sub
 

@@ -42,6 +42,17 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub ShowsSignatureBlock()
+        Dim Path = WriteCp11File("signed.XLS", Start, 5)
+        IO.File.AppendAllText(Path, vbCrLf & "[#E]" & vbCrLf & "Signed: A. Tester" & vbCrLf, Text.Encoding.Default)
+        Using frm = OpenViewer(Path)
+            Assert.Equal({"Chart", Path, "Signature"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Assert.Equal("Signed: A. Tester" & vbCrLf, DirectCast(Field(frm, "SignatureText"), TextBox).Text)
+            Assert.Equal(5, Table(frm, 0).Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddTablesStopsAtTwentyFourSeries()
         Using Boxes As New Dialogs()
             Using frm = OpenViewer(WriteCp11File("add0.XLS", Start, 5))
