@@ -47,8 +47,8 @@ Public Class ViewerRulesTests
             Invoke(Stat, "OnPopup", EventArgs.Empty)
             Stat.MenuItems(1).PerformClick()
             Dim Text = DirectCast(Field(frm, "StatisticText"), TextBox).Lines
-            Dim Periods = Text.Where(Function(l) l.StartsWith("Alarm periods: ")).ToArray()
-            Assert.Equal({"Alarm periods: 2", "Alarm periods: 4"}, Periods)
+            Dim Periods = Text.Where(Function(l) l.StartsWith("Readings: ")).ToArray()
+            Assert.Equal({"Readings: 2", "Readings: 4"}, Periods)
             Assert.Contains("From: 03/13/2026 13:00:00", Text)
             Assert.Contains("Alarm count: 6", Text)
             Assert.Contains("Alarm time: 06:00:00", Text)

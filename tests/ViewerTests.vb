@@ -188,7 +188,7 @@ Public Class ViewerTests
             Assert.Contains("Mean: 44.500", Text)
             Assert.Contains("Std. dev.: 3.028", Text)
             Assert.Contains("MKT: 25.000", Text)
-            Assert.Contains("Alarm periods: 3", Text)
+            Assert.Contains("Readings: 3", Text)
             Assert.Contains("Alarm count: 3", Text)
             Stat.MenuItems(1).PerformClick()
             Text = DirectCast(Field(frm, "StatisticText"), TextBox).Text
