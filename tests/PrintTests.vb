@@ -52,8 +52,7 @@ Public Class PrintTests
     <Fact>
     Public Sub NotesStatisticsAndChartPages()
         Using frm = OpenViewer(WriteCp11File("printn.XLS", #3/1/2026 8:00:00 AM#, 20))
-            Dim Menu = Function(n As String) DirectCast(frm.GetType().GetProperty(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), MenuItem)
-            Menu("mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Lines = Enumerable.Range(1, 70).Select(Function(i) "note " & i).ToArray()
             Assert.Equal(CInt(Math.Ceiling(80 / LinesPerPage())), Pages(frm, "pd_PrintNotesPage"))
             Invoke(frm, "GenerateStatistik")

@@ -83,6 +83,19 @@ Public Module TestData
         Return frm
     End Function
 
+    Public Function MenuOf(frm As SW21.frmViewData, Name As String) As MenuItem
+        Return DirectCast(frm.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), MenuItem)
+    End Function
+
+    ''' <summary>Sets the limits of a channel block ("[#1]" …) in a written file.</summary>
+    Public Sub SetLimits(Path As String, Block As String, Low As String, High As String)
+        Dim Lines = IO.File.ReadAllLines(Path, Text.Encoding.Default)
+        Dim i = Array.IndexOf(Lines, Block)
+        Lines(i + 2) = "Alarm low = " & Low
+        Lines(i + 3) = "Alarm high = " & High
+        IO.File.WriteAllLines(Path, Lines, Text.Encoding.Default)
+    End Sub
+
     Public Function ChartOf(frm As SW21.frmViewData) As RoChart.RoChart
         Return DirectCast(Field(frm, "_Chart1"), RoChart.RoChart)
     End Function

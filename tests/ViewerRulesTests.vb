@@ -37,13 +37,9 @@ Public Class ViewerRulesTests
     <Fact>
     Public Sub AlarmPeriodsPerFile()
         Dim Path = WriteCp11File("alarm.XLS", Start, 10)
-        Dim Lines = IO.File.ReadAllLines(Path, Text.Encoding.Default)
-        Dim i = Array.IndexOf(Lines, "[#1]")
-        Lines(i + 2) = "Alarm low = 41"
-        Lines(i + 3) = "Alarm high = 45"
-        IO.File.WriteAllLines(Path, Lines, Text.Encoding.Default)
+        SetLimits(Path, "[#1]", "41", "45")
         Using frm = OpenViewer(Path)
-            Dim Stat = DirectCast(frm.GetType().GetProperty("mnuStatistik", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), MenuItem)
+            Dim Stat = MenuOf(frm, "mnuStatistik")
             Invoke(Stat, "OnPopup", EventArgs.Empty)
             Stat.MenuItems(1).PerformClick()
             Dim Text = DirectCast(Field(frm, "StatisticText"), TextBox).Lines

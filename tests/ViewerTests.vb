@@ -6,22 +6,9 @@ Public Class ViewerTests
 
     Private Shared ReadOnly Start As Date = #3/1/2026 8:00:00 AM#
 
-    Private Shared Function Menu(frm As SW21.frmViewData, Name As String) As MenuItem
-        Return DirectCast(frm.GetType().GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), MenuItem)
-    End Function
-
     Private Shared Function Table(frm As SW21.frmViewData, Index As Integer) As ListView
         Return DirectCast(Field(frm, "lwDataTables"), ListView())(Index)
     End Function
-
-    ''' <summary>Sets the limits of a channel block ("[#1]" …) in a written file.</summary>
-    Private Shared Sub SetLimits(Path As String, Block As String, Low As String, High As String)
-        Dim Lines = IO.File.ReadAllLines(Path, Text.Encoding.Default)
-        Dim i = Array.IndexOf(Lines, Block)
-        Lines(i + 2) = "Alarm low = " & Low
-        Lines(i + 3) = "Alarm high = " & High
-        IO.File.WriteAllLines(Path, Lines, Text.Encoding.Default)
-    End Sub
 
     <Fact>
     Public Sub ShowsFileWithLimitCellsRedAndChart()
@@ -62,7 +49,7 @@ Public Class ViewerTests
                 Dim Chart = ChartOf(frm)
                 Assert.Equal(24, Chart.ChartGroups.Group0.ChartData.SeriesList.Count + Chart.ChartGroups.Group1.ChartData.SeriesList.Count)
                 Assert.Equal({"At most 24 tables can be shown!"}, Boxes.Texts)
-                Menu(frm, "mnuAddTable").PerformClick()
+                MenuOf(frm, "mnuAddTable").PerformClick()
                 Assert.Equal(2, Boxes.Texts.Count)
             End Using
         End Using
@@ -73,10 +60,10 @@ Public Class ViewerTests
         Dim Path = WriteCp11File("save1.XLS", Start, 10)
         Using frm = OpenViewer(Path)
             frm.ShowTextFile(WriteCp11File("save2.XLS", Start.AddDays(1), 8))
-            Menu(frm, "mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Text = "checked by A" & vbCrLf & "second line"
             ChartOf(frm).ReadLabels({"Index=1", "Orientation=3", "Text=peak", "XPos=" & Format(Start.AddHours(2), ""), "YPos=520.000"})
-            Menu(frm, "mnuSave").PerformClick()
+            MenuOf(frm, "mnuSave").PerformClick()
             Assert.False(CBool(Field(frm, "AskToSaveCurrentFile")))
         End Using
         Using frm = OpenViewer(Path)
@@ -92,14 +79,14 @@ Public Class ViewerTests
     <Fact>
     Public Sub CloseAsksToSaveWhenChanged()
         Using frm = OpenViewer(WriteCp11File("close.XLS", Start, 5))
-            Menu(frm, "mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             Using Boxes As New Dialogs(DialogResult.Cancel)
-                Menu(frm, "mnuClose").PerformClick()
+                MenuOf(frm, "mnuClose").PerformClick()
                 Assert.Equal({"The data has changed. Save it?"}, Boxes.Texts)
             End Using
             Assert.True(frm.Visible)
             Using Boxes As New Dialogs(DialogResult.No)
-                Menu(frm, "mnuClose").PerformClick()
+                MenuOf(frm, "mnuClose").PerformClick()
             End Using
             Assert.True(frm.IsDisposed)
         End Using
@@ -109,21 +96,21 @@ Public Class ViewerTests
     Public Sub ViewMenusRangeToolbarAndNotes()
         Using frm = OpenViewer(WriteCp11File("view.XLS", Start, 72))
             Dim X = ChartOf(frm).ChartArea.AxisX
-            Menu(frm, "mnuShowDay").PerformClick()
+            MenuOf(frm, "mnuShowDay").PerformClick()
             Assert.Equal(Start.AddDays(1), Date.FromOADate(X.Max))
-            Menu(frm, "mnuNextRange").PerformClick()
+            MenuOf(frm, "mnuNextRange").PerformClick()
             Assert.Equal(Start.AddHours(12), Date.FromOADate(X.Min))
-            Menu(frm, "mnuPreviousView").PerformClick()
+            MenuOf(frm, "mnuPreviousView").PerformClick()
             Assert.Equal(Start, Date.FromOADate(X.Min))
-            Menu(frm, "mnuDefaultView").PerformClick()
+            MenuOf(frm, "mnuDefaultView").PerformClick()
             Assert.Equal(Start.AddHours(71), Date.FromOADate(X.Max))
-            Menu(frm, "mnuShowToolbar").PerformClick()
+            MenuOf(frm, "mnuShowToolbar").PerformClick()
             Assert.False(frm.ToolBar1.Visible)
-            Menu(frm, "mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Text = "kept"
-            Menu(frm, "mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             Assert.Equal(2, frm.TabControl1.TabCount)
-            Menu(frm, "mnuNotes").PerformClick()
+            MenuOf(frm, "mnuNotes").PerformClick()
             Assert.Equal("kept", DirectCast(Field(frm, "NotesText"), TextBox).Text)
         End Using
     End Sub
@@ -132,13 +119,13 @@ Public Class ViewerTests
     Public Sub ChartMenusLegendSecondAxisAndManualScale()
         Using frm = OpenViewer(WriteCp11File("chart.XLS", Start, 24))
             Dim Chart = ChartOf(frm)
-            Menu(frm, "mnuLegendTop").PerformClick()
+            MenuOf(frm, "mnuLegendTop").PerformClick()
             Assert.Equal(CompassEnum.North, Chart.Legend.Compass)
-            Menu(frm, "mnuLegendHide").PerformClick()
+            MenuOf(frm, "mnuLegendHide").PerformClick()
             Assert.False(Chart.Legend.Visible)
-            Menu(frm, "mnuYAxis").PerformClick()
+            MenuOf(frm, "mnuYAxis").PerformClick()
             Assert.False(Chart.ChartArea.AxisY2.Visible)
-            Menu(frm, "mnuScaleManual").PerformClick()
+            MenuOf(frm, "mnuScaleManual").PerformClick()
             Assert.True(DirectCast(Field(Chart, "_txtScaleY2Min"), TextBox).Visible)
         End Using
     End Sub
@@ -148,7 +135,7 @@ Public Class ViewerTests
         Using frm = OpenViewer(WriteCp11File("late.XLS", Start.AddHours(5), 4))
             frm.ShowTextFile(WriteCp11File("early.XLS", Start, 3))
             frm.ShowTextFile(WriteCp11File("last.XLS", Start.AddDays(1), 2))
-            Menu(frm, "mnuCombine").PerformClick()
+            MenuOf(frm, "mnuCombine").PerformClick()
             Dim Rows = Table(frm, 0).Items.Cast(Of ListViewItem)
             Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8", "9"}, Rows.Select(Function(r) r.Text).ToArray())
             Assert.Equal({"08:00:00", "09:00:00", "10:00:00", "13:00:00", "14:00:00", "15:00:00", "16:00:00", "08:00:00", "09:00:00"}, Rows.Select(Function(r) r.SubItems(2).Text).ToArray())
@@ -156,8 +143,8 @@ Public Class ViewerTests
         End Using
         Using frm = OpenViewer(WriteCp11File("r1.XLS", Start, 48))
             frm.ShowTextFile(WriteCp11File("r2.XLS", Start.AddDays(3), 5))
-            Menu(frm, "mnuShowDay").PerformClick()
-            Menu(frm, "mnuReduce").PerformClick()
+            MenuOf(frm, "mnuShowDay").PerformClick()
+            MenuOf(frm, "mnuReduce").PerformClick()
             Assert.Equal(25, Table(frm, 0).Items.Count)
             Assert.Equal("25", Table(frm, 0).Items(24).Text)
         End Using
@@ -168,9 +155,9 @@ Public Class ViewerTests
         Using frm = OpenViewer(WriteCp11File("s1.XLS", Start, 5))
             frm.ShowTextFile(WriteCp11File("s2.XLS", Start.AddDays(2).AddHours(3), 5))
             Dim Second = ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(2)
-            Menu(frm, "mnuSynchHour").PerformClick()
+            MenuOf(frm, "mnuSynchHour").PerformClick()
             Assert.Equal(Start, Date.FromOADate(Second.X(0)))
-            Menu(frm, "mnuSynchReset").PerformClick()
+            MenuOf(frm, "mnuSynchReset").PerformClick()
             Assert.Equal(Start.AddDays(2).AddHours(3), Date.FromOADate(Second.X(0)))
         End Using
     End Sub
@@ -180,7 +167,7 @@ Public Class ViewerTests
         Dim Path = WriteCp11File("stat.XLS", Start, 10)
         SetLimits(Path, "[#1]", "-.-", "47")
         Using frm = OpenViewer(Path)
-            Dim Stat = Menu(frm, "mnuStatistik")
+            Dim Stat = MenuOf(frm, "mnuStatistik")
             Invoke(Stat, "OnPopup", EventArgs.Empty)
             Assert.Equal({"Total", Path}, Stat.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
             Stat.MenuItems(0).PerformClick()
@@ -211,7 +198,7 @@ Public Class ViewerTests
                                    Dlg.btOK.PerformClick()
                                    Return True
                                End Function
-                Menu(frm, "mnuScaleX").PerformClick()
+                MenuOf(frm, "mnuScaleX").PerformClick()
             End Using
             Dim X = ChartOf(frm).ChartArea.AxisX
             Assert.Equal({Start.Date.AddDays(1).AddHours(6), Start.Date.AddDays(2).AddHours(6)}, {Date.FromOADate(X.Min), Date.FromOADate(X.Max)})
@@ -221,7 +208,7 @@ Public Class ViewerTests
     <Fact>
     Public Sub HelpInfoShowsAboutBox()
         Using frm = OpenViewer(WriteCp11File("help.XLS", Start, 5))
-            Menu(frm, "mnuInfo").PerformClick()
+            MenuOf(frm, "mnuInfo").PerformClick()
             Dim About = Application.OpenForms.OfType(Of SW21.SplashScreen1).Single()
             Assert.Contains(SW21.Main.AppVersion, About.lblVersion.Text)
             About.Close()
