@@ -46,6 +46,52 @@ Public Class StartTests
         End Try
     End Sub
 
+    ''' <summary>A start of the program: the settings are read anew, as at a new process.</summary>
+    Private Shared Function StartMain() As SW21.frmAzDevices
+        GetType(SW21.My.MySettings).GetField("defaultInstance", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, New SW21.My.MySettings())
+        Dim frm As New SW21.frmAzDevices()
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>Deletes the test runner's saved settings (Mono keeps them in a user.config below LocalApplicationData).</summary>
+    Private Shared Sub DeleteSavedSettings()
+        Dim Runner = IO.Path.GetFileName(Assembly.GetEntryAssembly().Location) & "_"
+        For Each Config In IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "user.config", IO.SearchOption.AllDirectories)
+            If Config.Contains(Runner) Then IO.File.Delete(Config)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartKeepsDefaultsPositionAndLanguage()
+        Dim Saved = SW21.My.Settings
+        Dim German = IO.Path.Combine(Application.StartupPath, "Deutsch.txt")
+        IO.File.WriteAllText(German, IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "English.txt")).Replace("000300=File", "000300=Datei"))
+        Try
+            DeleteSavedSettings()
+            Dim frm = StartMain()
+            frm.Left = 140
+            frm.BeendenToolStripMenuItem.PerformClick()
+            SW21.My.Settings.Save()
+            Assert.Equal("English", New SW21.My.MySettings().Language)
+            frm = StartMain()
+            Assert.Equal({"File", "140", "500"}, {frm.DateiToolStripMenuItem.Text, CStr(frm.Left), CStr(SW21.My.Settings.ChartViewWidth)})
+            frm.LanguageToolStripMenuItem.ShowDropDown()
+            frm.LanguageToolStripMenuItem.DropDownItems.Cast(Of ToolStripMenuItem).Single(Function(i) i.Text = "Deutsch").PerformClick()
+            frm.BeendenToolStripMenuItem.PerformClick()
+            SW21.My.Settings.Save()
+            frm = StartMain()
+            Assert.Equal("Datei", frm.DateiToolStripMenuItem.Text)
+            frm.Close()
+        Finally
+            IO.File.Delete(German)
+            DeleteSavedSettings()
+            GetType(SW21.My.MySettings).GetField("defaultInstance", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Saved)
+            SW21.Main.ReadLanguageFromResources()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub IniFileReadsGraphSectionsInOrderAndChartValues()
         SW21.IniFile.ReadIniFile()

@@ -12,10 +12,6 @@ Public Class ViewsTests
         Return View
     End Function
 
-    Private Shared Sub Click(View As Control, Handler As String)
-        Invoke(View, Handler, View, EventArgs.Empty)
-    End Sub
-
     <Fact>
     Public Sub Cp11AutoSearchReadsDeviceAndAdjustRules()
         Dim View = Shown(Of SW21.CP11View)()
@@ -25,7 +21,7 @@ Public Class ViewsTests
         Using Boxes As New Dialogs()
             For Each Value In {"", "120", "40", "60"}
                 View.txtRefCP11.Text = Value
-                Click(View, "btnAdjustCP11_Click")
+                View.btnAdjustCP11.PerformClick()
             Next
             Assert.Equal({"Enter a value", "Invalid value", "First point ok", "ok"}, Boxes.Texts)
         End Using
@@ -79,6 +75,7 @@ Public Class ViewsTests
         Dim frm As New SW21.frmDeviceNotFound()
         frm.Show()
         Application.DoEvents()
+        Assert.Equal("Device not found", frm.Text)
         Assert.Contains("Device not found", frm.Controls.Cast(Of Control).Select(Function(c) c.Text))
         Using Boxes As New Dialogs()
             Invoke(frm, "LinkLabel1_LinkClicked", frm, Nothing)

@@ -94,7 +94,6 @@ Partial Class CP11View
         Me.btnAdjustCP11.Tag = "29"
         Me.btnAdjustCP11.Text = "$Adjust"
         Me.btnAdjustCP11.UseVisualStyleBackColor = True
-        Me.btnAdjustCP11.Visible = False
         '
         'Label14
         '
@@ -106,7 +105,6 @@ Partial Class CP11View
         Me.Label14.Tag = "26"
         Me.Label14.Text = "$Ref Value"
         Me.Label14.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.Label14.Visible = False
         '
         'txtRefCP11
         '
@@ -114,7 +112,6 @@ Partial Class CP11View
         Me.txtRefCP11.Name = "txtRefCP11"
         Me.txtRefCP11.Size = New System.Drawing.Size(58, 20)
         Me.txtRefCP11.TabIndex = 256
-        Me.txtRefCP11.Visible = False
         '
         'Label15
         '
@@ -126,7 +123,6 @@ Partial Class CP11View
         Me.Label15.TabIndex = 255
         Me.Label15.Tag = "25"
         Me.Label15.Text = "$Humi Adjust"
-        Me.Label15.Visible = False
         '
         'dtpInterval
         '

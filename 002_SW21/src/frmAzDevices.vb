@@ -152,7 +152,8 @@ Public Class frmAzDevices
     Private Sub ÖffnenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ÖffnenToolStripMenuItem.Click
         Try
             Dim openFileDialog1 As New OpenFileDialog()
-            openFileDialog1.Filter = "*.xls|*.xls"
+            ' Mono matches the pattern case-sensitively, and the downloads are saved as .XLS.
+            openFileDialog1.Filter = "*.xls|*.xls;*.XLS"
             If openFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' Each file opens in its own non-modal window.
                 Dim frmData As frmViewData = New frmViewData(openFileDialog1.FileName)
