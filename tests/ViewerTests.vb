@@ -59,7 +59,7 @@ Public Class ViewerTests
     Public Sub SaveRoundTripsTablesNotesAndLabels()
         Dim Path = WriteCp11File("save1.XLS", Start, 10)
         Using frm = OpenViewer(Path)
-            frm.ShowTextFile(WriteCp11File("save2.XLS", Start.AddDays(1), 8))
+            frm.ShowTextFile(WriteCl11File("save2.XLS", Start.AddDays(1), 8))
             MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Text = "checked by A" & vbCrLf & "second line"
             ChartOf(frm).ReadLabels({"Index=1", "Orientation=3", "Text=peak", "XPos=" & Format(Start.AddHours(2), ""), "YPos=520.000"})
@@ -69,6 +69,7 @@ Public Class ViewerTests
         Using frm = OpenViewer(Path)
             Assert.Equal({"Chart", "/tmp/save1.XLS", "/tmp/save2.XLS", "Notes"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
             Assert.Equal({10, 8}, {Table(frm, 0).Items.Count, Table(frm, 1).Items.Count})
+            Assert.Equal(7, Table(frm, 1).Items(7).SubItems.Count)
             Assert.Equal("checked by A" & vbCrLf & "second line", DirectCast(Field(frm, "NotesText"), TextBox).Text.TrimEnd())
             Dim Lbl = ChartOf(frm).ChartLabels(0)
             Assert.Equal({"peak", "1", "0"}, {Lbl.Text, CStr(Lbl.AttachMethodData.GroupIndex), CStr(Lbl.AttachMethodData.SeriesIndex)})
@@ -108,8 +109,11 @@ Public Class ViewerTests
             Assert.False(frm.ToolBar1.Visible)
             MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Text = "kept"
+            Invoke(frm, "GenerateStatistik")
+            frm.TabControl1.SelectedIndex = 2
             MenuOf(frm, "mnuNotes").PerformClick()
-            Assert.Equal(2, frm.TabControl1.TabCount)
+            Assert.Equal(3, frm.TabControl1.TabCount)
+            Assert.True(frm.TabControl1.SelectedTab.Visible)
             MenuOf(frm, "mnuNotes").PerformClick()
             Assert.Equal("kept", DirectCast(Field(frm, "NotesText"), TextBox).Text)
         End Using

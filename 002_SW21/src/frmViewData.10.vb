@@ -301,6 +301,9 @@ Partial Public Class frmViewData
             Else
                 ' The lines are kept before the tab is dropped, so reopening it restores the text.
                 NotesTextLines = NotesText.Lines
+                ' Mono keeps the index of a removed selected tab and then shows no page or fails to
+                ' paint the tab control, so the tab before it is selected first.
+                If TabControl1.SelectedTab Is NotesTab Then TabControl1.SelectedIndex = TabControl1.SelectedIndex - 1
                 TabControl1.Controls.Remove(NotesTab)
                 NotesTab = Nothing
                 mnuNotes.Checked = False

@@ -449,8 +449,8 @@ Partial Public Class frmViewData
                     Writer.WriteLine(txtDataHeader(iTabIndex).Lines(iCount))
                 Next iCount
                 For Each LvItem In lwDataTables(iTabIndex).Items
-                    ' Column 0, the row number, is not written. Only columns 1 to 5 are written,
-                    ' each behind a tab, depending on how many columns the table has.
+                    ' Column 0, the row number, is not written. Columns 1 to 6 are written, each
+                    ' behind a tab, depending on how many columns the table has.
                     sLine = LvItem.SubItems(1).Text
                     sLine = sLine & vbTab & LvItem.SubItems(2).Text
                     If lwDataTables(iTabIndex).Columns.Count >= 4 Then
@@ -461,6 +461,9 @@ Partial Public Class frmViewData
                     End If
                     If lwDataTables(iTabIndex).Columns.Count >= 6 Then
                         sLine = sLine & vbTab & LvItem.SubItems(5).Text
+                    End If
+                    If lwDataTables(iTabIndex).Columns.Count >= 7 Then
+                        sLine = sLine & vbTab & LvItem.SubItems(6).Text
                     End If
                     Writer.WriteLine(sLine)
                 Next

@@ -98,7 +98,11 @@ Partial Public Class frmViewData
             width = Math.Min(Chart1.Height * (1000 / Chart1.Width), 780)
             ' Placed at a fixed x of 50 and stretched to width by drawHeight, so the printed
             ' proportions follow those two values, not the bitmap's.
+            ' Mono prints images, unlike text, in the hundredths of an inch of this layout, so the
+            ' image is drawn without pd_ScalePage's scale, which is then set again for the text.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then ev.Graphics.ResetTransform()
             ev.Graphics.DrawImage(bChart, New Rectangle(50, CInt(y_pos + 30), width, drawHeight))
+            pd_ScalePage(sender, ev)
 
             ' Footers start one blank line below the chart.
             y_pos += drawHeight + 30 + Me.printFont.GetHeight(ev.Graphics)
@@ -388,10 +392,14 @@ Partial Public Class frmViewData
 
     ''' <summary>
     ''' Runs first on every printed page. Mono's printer graphics place coordinates in points while the
-    ''' page and margin bounds are in hundredths of an inch, so the page is scaled to match them.
+    ''' page and margin bounds are in hundredths of an inch, so the page is scaled to match them. Mono
+    ''' prints the whole job through one Graphics, so the scale is set anew on each page, not added.
     ''' </summary>
     Private Sub pd_ScalePage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then ev.Graphics.ScaleTransform(0.72F, 0.72F)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ev.Graphics.ResetTransform()
+            ev.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
     End Sub
 
     Private Sub PrintTable()
@@ -404,8 +412,9 @@ Partial Public Class frmViewData
             print_dlg.Document = pd
 
             ' The arrays are indexed one below the tab index, so with the first tab selected this
-            ' index is -1.
-            If Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count > 0 Then
+            ' index is -1. Rows are selected in the visible virtual list: under Mono the hidden data
+            ' list never holds that selection.
+            If Me.lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count > 0 Then
                 ' Selection is offered only when rows are selected in the current table.
                 print_dlg.AllowSelection = True
             End If
@@ -526,6 +535,9 @@ Partial Public Class frmViewData
                         End If
                         If Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(PrintLine).SubItems.Count > 5 Then
                             text = text & spaceString & Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(PrintLine).SubItems(5).Text
+                        End If
+                        If Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(PrintLine).SubItems.Count > 6 Then
+                            text = text & spaceString & Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(PrintLine).SubItems(6).Text
                         End If
                     Else
                         text = " "

@@ -50,7 +50,7 @@ Partial Public Class frmViewData
                     ' A row with only one subitem prints as a blank line.
                     If (lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems.Count > 1) Then
                         ' The first column is printed as a four digit number, so "7" becomes
-                        ' "0007". Only the first six columns are printed.
+                        ' "0007". At most seven columns are printed.
                         line = Format(RoVal(lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems(0).Text), "0000")
                         line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems(1).Text
                         line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems(2).Text
@@ -63,6 +63,9 @@ Partial Public Class frmViewData
                         If (lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems.Count > 5) Then
                             line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems(5).Text
                         End If
+                        If (lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems.Count > 6) Then
+                            line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items(cnt).SubItems(6).Text
+                        End If
                     Else
                         line = " "
                     End If
@@ -71,6 +74,7 @@ Partial Public Class frmViewData
                     cnt = cnt - (numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items.Count)
                     'keine drucken
                     cnt = cnt + (numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).Items.Count)
+                    line = ""
                 End If
                 ' Lines are placed from the top margin, one font height apart.
                 yPos = topmargin + (lineCount * printFont.GetHeight(ev.Graphics))
@@ -118,7 +122,8 @@ Partial Public Class frmViewData
 
     ''' <summary>
     ''' This uses the same layout as pd_PrintSelectedPages but prints only the selected rows. It
-    ''' always starts at page 1 and ignores the page range.
+    ''' always starts at page 1 and ignores the page range. The rows are those selected in the
+    ''' visible virtual list: under Mono the hidden data list never holds that selection.
     ''' </summary>
     Private Sub pd_PrintSelected(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
 
@@ -139,36 +144,40 @@ Partial Public Class frmViewData
         Try
             numberOfLines = txtDataHeader(Me.TabControl1.SelectedIndex - 1).Lines.Length
             linesPerPage = Math.Round(ev.MarginBounds.Height / printFont.GetHeight(ev.Graphics)) - 2
-            Dim totalPages As Integer = Math.Ceiling((numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10) / linesPerPage)
+            Dim totalPages As Integer = Math.Ceiling((numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10) / linesPerPage)
 
-            While lineCount < linesPerPage And cnt < numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10
+            While lineCount < linesPerPage And cnt < numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10
                 If cnt < numberOfLines Then
                     line = txtDataHeader(Me.TabControl1.SelectedIndex - 1).Lines(cnt)
                     line = line.Replace(Chr(9), Chr(32))
-                ElseIf cnt < numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count Then
+                ElseIf cnt < numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count Then
                     'kompleten Datensatz drucken
                     cnt = cnt - numberOfLines
-                    If (lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 1) Then
-                        line = Format(RoVal(lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(0).Text), "0000")
-                        line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(1).Text
-                        line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(2).Text
-                        If (lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 3) Then
-                            line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(3).Text
+                    If (lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 1) Then
+                        line = Format(RoVal(lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(0).Text), "0000")
+                        line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(1).Text
+                        line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(2).Text
+                        If (lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 3) Then
+                            line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(3).Text
                         End If
-                        If (lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 4) Then
-                            line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(4).Text
+                        If (lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 4) Then
+                            line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(4).Text
                         End If
-                        If (lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 5) Then
-                            line += "    " + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(5).Text
+                        If (lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 5) Then
+                            line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(5).Text
+                        End If
+                        If (lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems.Count > 6) Then
+                            line += "    " + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems(cnt).SubItems(6).Text
                         End If
                     Else
                         line = " "
                     End If
                     cnt += numberOfLines
                 Else
-                    cnt = cnt - (numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count)
+                    cnt = cnt - (numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count)
                     'keine drucken
-                    cnt = cnt + (numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count)
+                    cnt = cnt + (numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count)
+                    line = ""
                 End If
                 yPos = topmargin + (lineCount * printFont.GetHeight(ev.Graphics))
                 ev.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, _
@@ -193,7 +202,7 @@ Partial Public Class frmViewData
 
             ' Here printing ends when all header, row and extra lines are used up, not by page
             ' number.
-            If cnt < numberOfLines + lwDataTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10 Then
+            If cnt < numberOfLines + lwVirtualTables(Me.TabControl1.SelectedIndex - 1).SelectedItems.Count + 10 Then
                 ev.HasMorePages = True
                 Return
             Else
