@@ -20,10 +20,10 @@ Public Class RoChartTests
         Using frm = OpenViewer(WriteCp11File("graphs.XLS", Start, 24))
             Dim Chart = ChartOf(frm)
             Dim G0 = Chart.ChartGroups.Group0.ChartData.SeriesList, G1 = Chart.ChartGroups.Group1.ChartData.SeriesList
-            Assert.Equal({"Humidity", "Temperature"}, G0.Select(Function(s) s.Label).ToArray())
-            Assert.Equal({"CO2", "CO2"}, G1.Select(Function(s) s.Label).ToArray())
+            Assert.Equal({"Humidity", "Temperature"}, G0.Cast(Of ChartDataSeries).Select(Function(s) s.Label).ToArray())
+            Assert.Equal({"CO2", "CO2"}, G1.Cast(Of ChartDataSeries).Select(Function(s) s.Label).ToArray())
             Assert.Equal(Color.Green.ToArgb, G1(0).LineStyle.Color.ToArgb)
-            Assert.Equal({True, False}, G1.Select(Function(s) s.Visible).ToArray())
+            Assert.Equal({True, False}, G1.Cast(Of ChartDataSeries).Select(Function(s) s.Display = SeriesDisplayEnum.Show).ToArray())
             Assert.Equal(40.0, G0(0).Y(0), 3)
             Assert.Equal(730.0, G1(0).Y(23), 3)
         End Using
@@ -35,7 +35,8 @@ Public Class RoChartTests
             Dim Chart = ChartOf(frm)
             Dim X = Chart.ChartArea.AxisX
             Dim FullMin = X.Min, FullMax = X.Max
-            Dim Expected = X.FromPixel(200, Chart.PlotRectangle())
+            Dim Expected, Y As Double
+            Chart.ChartGroups.Group0.CoordToDataCoord(200, 150, Expected, Y)
             Chart.Util = RoChart.RoChart.eUtil.Magnifier
             Mouse(Chart, "OnMouseDown", MouseButtons.Left, 200, 150)
             Mouse(Chart, "OnMouseMove", MouseButtons.Left, 300, 300)
@@ -98,6 +99,10 @@ Public Class RoChartTests
             Invoke(Y1Max, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal(85.0, Chart.ChartArea.AxisY.Max)
             Assert.False(Chart.ChartArea.AxisY.AutoMax)
+            frm.TabControl1.SelectedIndex = 1
+            Chart.SynchGraph(RoChart.RoChart.eSynchMode.First)
+            Assert.Equal(85.0, Chart.ChartArea.AxisY.Max)
+            frm.TabControl1.SelectedIndex = 0
             Chart.ScaleManual(False)
             Assert.True(Chart.ChartArea.AxisY.AutoMax)
             Assert.False(Y1Max.Visible)
@@ -157,6 +162,21 @@ Public Class RoChartTests
         End Using
     End Sub
 
+    ''' <summary>Pixels (every second one each way) of the chart drawn in the selected graph's colour.</summary>
+    Private Shared Function SelectedPixels(Chart As RoChart.RoChart) As Integer
+        Dim Count As Integer = 0
+        Dim Selected = DirectCast(Field(Chart, "Settings"), RoChart.RoChart.tsChartStyle).SelectedStyle.Color.ToArgb
+        Using Page As New Bitmap(Chart.Width, Chart.Height)
+            Chart.DrawToBitmap(Page, New Rectangle(0, 0, Chart.Width, Chart.Height))
+            For x = 0 To Page.Width - 1 Step 2
+                For y = 0 To Page.Height - 1 Step 2
+                    If Page.GetPixel(x, y).ToArgb = Selected Then Count += 1
+                Next
+            Next
+        End Using
+        Return Count
+    End Function
+
     <Fact>
     Public Sub SelectorPicksNearestGraphForMenu()
         Using frm = OpenViewer(WriteCp11File("select.XLS", Start, 24))
@@ -167,12 +187,18 @@ Public Class RoChartTests
             Mouse(Chart, "OnMouseDown", MouseButtons.Left, px + 2, py + 3)
             Dim Items = Popup(Chart)
             Assert.True(Items(3).Enabled And Items(3).Checked)
+            Assert.True(SelectedPixels(Chart) > 0)
+            Items(3).PerformClick()
+            Assert.Equal(SeriesDisplayEnum.Exclude, Co2.ChartData.SeriesList(0).Display)
+            Assert.Equal(0, SelectedPixels(Chart))
+            Items = Popup(Chart)
+            Items(3).PerformClick()
             Items(4).PerformClick()
-            Assert.Equal({False, False}, Chart.ChartGroups.Group0.ChartData.SeriesList.Select(Function(s) s.Visible).ToArray())
-            Assert.True(Co2.ChartData.SeriesList(0).Visible)
+            Assert.Equal({False, False}, Chart.ChartGroups.Group0.ChartData.SeriesList.Cast(Of ChartDataSeries).Select(Function(s) s.Display = SeriesDisplayEnum.Show).ToArray())
+            Assert.Equal(SeriesDisplayEnum.Show, Co2.ChartData.SeriesList(0).Display)
             Items(5).PerformClick()
-            Assert.Equal({True, True}, Chart.ChartGroups.Group0.ChartData.SeriesList.Select(Function(s) s.Visible).ToArray())
-            Assert.Equal({True, False}, Co2.ChartData.SeriesList.Select(Function(s) s.Visible).ToArray())
+            Assert.Equal({True, True}, Chart.ChartGroups.Group0.ChartData.SeriesList.Cast(Of ChartDataSeries).Select(Function(s) s.Display = SeriesDisplayEnum.Show).ToArray())
+            Assert.Equal({True, False}, Co2.ChartData.SeriesList.Cast(Of ChartDataSeries).Select(Function(s) s.Display = SeriesDisplayEnum.Show).ToArray())
             Items(1).PerformClick()
             Assert.Equal(RoChart.RoChart.eUtil.Roller, Chart.Util)
         End Using

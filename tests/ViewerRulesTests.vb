@@ -26,7 +26,7 @@ Public Class ViewerRulesTests
     Public Sub ClFileShowsFourChannels()
         Using frm = OpenViewer(WriteCl11File("cl11.XLS", Start, 6))
             Dim Chart = ChartOf(frm)
-            Assert.Equal({"Humidity", "Temperature", "Temperature"}, Chart.ChartGroups.Group0.ChartData.SeriesList.Select(Function(s) s.Label).ToArray())
+            Assert.Equal({"Humidity", "Temperature", "Temperature"}, Chart.ChartGroups.Group0.ChartData.SeriesList.Cast(Of C1.Win.C1Chart.ChartDataSeries).Select(Function(s) s.Label).ToArray())
             Assert.Equal(18.33, Chart.ChartGroups.Group0.ChartData.SeriesList(2).Y(0), 2)
             Assert.Equal(261.0, Chart.ChartGroups.Group1.ChartData.SeriesList(0).Y(5))
             Invoke(frm, "GenerateStatistik")

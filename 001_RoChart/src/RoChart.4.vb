@@ -6,6 +6,12 @@ Imports C1.Win.C1Chart
 Partial Public Class RoChart
     Inherits C1Chart
 
+    ''' <summary>
+    ''' True while the Y limits are scaled manually (ScaleManual True), also while the limit boxes
+    ''' are hidden because the chart is not shown.
+    ''' </summary>
+    Private ScaleManually As Boolean
+
 #Region "Graphs"
 
     ''' <summary>
@@ -13,35 +19,55 @@ Partial Public Class RoChart
     ''' n-th series added takes GraphStyle(n); a copy of the settings and of the points is kept.
     ''' </summary>
     Public Sub AddGraph(ByVal GraphSettings As GraphSettings, ByVal X() As Double, ByVal Y() As Single)
+        Dim n As Integer
+        Dim Group As Integer
+        Dim Series As ChartDataSeries
+        Dim Style As GraphStyle
+        Dim Zone As AlarmZone
+
         Try
-            Dim n As Integer = ChartGroups.Group0.ChartData.SeriesList.Count + ChartGroups.Group1.ChartData.SeriesList.Count
-            Dim Group As Integer = If(GraphSettings.YAxis = 1, 1, 0)
-            Dim Series As ChartDataSeries = ChartGroups(Group).ChartData.SeriesList.AddNewSeries()
-            Dim Style As GraphStyle = Settings.GraphStyle(n Mod Settings.GraphStyle.Length)
+            n = GraphCount()
+            Group = 0
+            If GraphSettings.YAxis = 1 Then Group = 1
+            Series = ChartGroups(Group).ChartData.SeriesList.AddNewSeries()
+            Style = Settings.GraphStyle(n Mod Settings.GraphStyle.Length)
             Series.Label = GraphSettings.Name
-            Series.X = CType(X.Clone(), Double())
-            Series.Y = Array.ConvertAll(Y, Function(v As Single) CDbl(v))
+            Series.X.CopyDataIn(X)
+            Series.Y.CopyDataIn(Y)
             Series.LineStyle.Color = Style.Color
             Series.LineStyle.Pattern = Style.LineStyle
             Series.LineStyle.Thickness = Style.Thickness
-            Series.SymbolShape = Style.Symbol
-            Series.Visible = GraphSettings.VisibleState <> GraphSettings.eVisibleState.Unvisible
+            Series.SymbolStyle.Shape = Style.Symbol
+            If GraphSettings.VisibleState = GraphSettings.eVisibleState.Unvisible Then
+                Series.Display = SeriesDisplayEnum.Exclude
+            Else
+                Series.Display = SeriesDisplayEnum.Show
+            End If
 
             ReDim Preserve GraphSettings1(n)
-            GraphSettings1(n) = New GraphSettings With {.YAxis = Group, .YAxisIsSwitched = GraphSettings.YAxisIsSwitched,
-                .SeriesIndex = ChartGroups(Group).ChartData.SeriesList.Count - 1, .VisibleState = GraphSettings.VisibleState,
-                .AlertLow = GraphSettings.AlertLow, .AlertHigh = GraphSettings.AlertHigh, .AlertEnable = GraphSettings.AlertEnable,
-                .ShowAlert = GraphSettings.ShowAlert, .Description = GraphSettings.Description, .Name = GraphSettings.Name,
-                .Unit = GraphSettings.Unit, .XOffset = 0}
+            GraphSettings1(n) = New GraphSettings
+            GraphSettings1(n).YAxis = Group
+            GraphSettings1(n).YAxisIsSwitched = GraphSettings.YAxisIsSwitched
+            GraphSettings1(n).SeriesIndex = ChartGroups(Group).ChartData.SeriesList.Count - 1
+            GraphSettings1(n).VisibleState = GraphSettings.VisibleState
+            GraphSettings1(n).AlertLow = GraphSettings.AlertLow
+            GraphSettings1(n).AlertHigh = GraphSettings.AlertHigh
+            GraphSettings1(n).AlertEnable = GraphSettings.AlertEnable
+            GraphSettings1(n).ShowAlert = GraphSettings.ShowAlert
+            GraphSettings1(n).Description = GraphSettings.Description
+            GraphSettings1(n).Name = GraphSettings.Name
+            GraphSettings1(n).Unit = GraphSettings.Unit
+            GraphSettings1(n).XOffset = 0
             ReDim Preserve sOriginalData(n)
             sOriginalData(n).XData = CType(X.Clone(), Double())
             sOriginalData(n).YData = CType(Y.Clone(), Single())
 
-            Dim Zone As New AlarmZone With {.GroupIndex = Group, .LowerExtent = GraphSettings.AlertLow,
-                .UpperExtent = GraphSettings.AlertHigh, .BackColor = Style.Color}
-            ChartArea.PlotArea.AlarmZones.Add(Zone)
+            Zone = ChartArea.PlotArea.AlarmZones.AddNewZone()
+            Zone.GroupIndex = Group
+            Zone.LowerExtent = GraphSettings.AlertLow
+            Zone.UpperExtent = GraphSettings.AlertHigh
+            Zone.BackColor = Style.Color
             UpdateAlarmZone(n)
-            Me.Invalidate()
         Catch ex As Exception
             RaiseEvent RoChartException(ex.Message, ex.StackTrace)
         End Try
@@ -56,34 +82,45 @@ Partial Public Class RoChart
         Return ChartGroups.Group0.ChartData.SeriesList.Count + ChartGroups.Group1.ChartData.SeriesList.Count
     End Function
 
+    Private Function IsShown(ByVal n As Integer) As Boolean
+        Return Series(n).Display = SeriesDisplayEnum.Show
+    End Function
+
     ''' <summary>The alarm zone of graph n shows while its alert is enabled and shown and the graph is visible.</summary>
     Private Sub UpdateAlarmZone(ByVal n As Integer)
-        ChartArea.PlotArea.AlarmZones(n).Visible = GraphSettings1(n).AlertEnable And GraphSettings1(n).ShowAlert And Series(n).Visible
+        ChartArea.PlotArea.AlarmZones(n).Visible = GraphSettings1(n).AlertEnable And GraphSettings1(n).ShowAlert And IsShown(n)
     End Sub
+
+    ''' <summary>Pixel rectangle of the plot area.</summary>
+    Private Function PlotAreaBounds() As Rectangle
+        Return New Rectangle(ChartArea.PlotArea.Location, ChartArea.PlotArea.Size)
+    End Function
 
     ''' <summary>Removes every series, label, alarm zone and the data kept for them.</summary>
     Public Sub Clear()
-        ChartGroups.Group0.ChartData.SeriesList.Clear()
-        ChartGroups.Group1.ChartData.SeriesList.Clear()
-        ChartLabels.LabelsCollection.Clear()
-        ChartArea.PlotArea.AlarmZones.Clear()
-        GraphSettings1 = New GraphSettings(0) {}
-        sOriginalData = Nothing
-        SelectedGraph = -1
-        SelectedLabel = -1
-        ZoomInit()
+        Try
+            ChartGroups.Group0.ChartData.SeriesList.Clear()
+            ChartGroups.Group1.ChartData.SeriesList.Clear()
+            ChartLabels.LabelsCollection.Clear()
+            ChartArea.PlotArea.AlarmZones.Clear()
+            GraphSettings1 = New GraphSettings(0) {}
+            sOriginalData = Nothing
+            SelectedGraph = -1
+            SelectedLabel = -1
+            ZoomInit()
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     Public Sub ShowY2Axis()
         Settings.UseY2Axis = True
         ChartArea.AxisY2.Visible = True
-        Me.Invalidate()
     End Sub
 
     Public Sub HideY2Axis()
         Settings.UseY2Axis = False
         ChartArea.AxisY2.Visible = False
-        Me.Invalidate()
     End Sub
 
 #End Region
@@ -91,7 +128,11 @@ Partial Public Class RoChart
 #Region "Zoom"
 
     Private Function Axes() As Axis()
-        Return {ChartArea.AxisX, ChartArea.AxisY, ChartArea.AxisY2}
+        Dim a(2) As Axis
+        a(0) = ChartArea.AxisX
+        a(1) = ChartArea.AxisY
+        a(2) = ChartArea.AxisY2
+        Return a
     End Function
 
     Private Function CurrentView() As clZoom.View
@@ -134,13 +175,20 @@ Partial Public Class RoChart
     ''' <summary>Default view: automatic axes (fixed Y limits while scaled manually), no zoom history.</summary>
     Public Sub ZoomInit()
         Dim View As New clZoom.View
-        If txtScaleY1Min.Visible Then
-            View.Auto = {True, False, False}
-            View.Min(1) = ChartArea.AxisY.Min : View.Max(1) = ChartArea.AxisY.Max
-            View.Min(2) = ChartArea.AxisY2.Min : View.Max(2) = ChartArea.AxisY2.Max
-        End If
-        ApplyView(View)
-        Zoom.Reset()
+        Try
+            If ScaleManually Then
+                View.Auto(1) = False
+                View.Auto(2) = False
+                View.Min(1) = ChartArea.AxisY.Min
+                View.Max(1) = ChartArea.AxisY.Max
+                View.Min(2) = ChartArea.AxisY2.Min
+                View.Max(2) = ChartArea.AxisY2.Max
+            End If
+            ApplyView(View)
+            Zoom.Reset()
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     Public Sub ZoomBack()
@@ -154,8 +202,13 @@ Partial Public Class RoChart
     ''' <summary>Shows one hour, day, week, month or year from the visible start.</summary>
     Public Sub ZoomArea(ByVal Area As eZoomArea)
         Dim Intervals() As DateInterval = {DateInterval.Hour, DateInterval.Day, DateInterval.WeekOfYear, DateInterval.Month, DateInterval.Year}
-        Dim Start As Date = Date.FromOADate(ChartArea.AxisX.Min)
-        ZoomX(Start.ToOADate, DateAdd(Intervals(Area), 1, Start).ToOADate)
+        Dim Start As Date
+        Try
+            Start = Date.FromOADate(ChartArea.AxisX.Min)
+            ZoomX(Start.ToOADate, DateAdd(Intervals(Area), 1, Start).ToOADate)
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     ''' <summary>Moves the visible X range by ScrollFactor of its width.</summary>
@@ -177,25 +230,36 @@ Partial Public Class RoChart
     ''' months or years.
     ''' </summary>
     Public Sub SynchGraph(ByVal Mode As eSynchMode)
+        Dim First As Double
+        Dim Start As Double
+        Dim Diff As Double
+        Dim X() As Double
+
         Try
             SynchReset()
             If sOriginalData Is Nothing Then Exit Sub
-            Dim First As Double = sOriginalData(0).XData(0)
+            First = sOriginalData(0).XData(0)
             For n As Integer = 4 To sOriginalData.Length - 1
-                Dim Start As Double = sOriginalData(n - n Mod 4).XData(0)
-                Dim Diff As Double = First - Start
-                Dim X() As Double = CType(sOriginalData(n).XData.Clone(), Double())
+                Start = sOriginalData(n - n Mod 4).XData(0)
+                Diff = First - Start
+                X = CType(sOriginalData(n).XData.Clone(), Double())
                 For i As Integer = 0 To X.Length - 1
                     Select Case Mode
-                        Case eSynchMode.First : X(i) += Diff
-                        Case eSynchMode.Hour : X(i) += Math.Round(Diff * 24) / 24
-                        Case eSynchMode.Day : X(i) += Math.Round(Diff)
-                        Case eSynchMode.Week : X(i) += Math.Round(Diff / 7) * 7
-                        Case eSynchMode.Month : X(i) = DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
-                        Case eSynchMode.Year : X(i) = DateAdd(DateInterval.Year, DateDiff(DateInterval.Year, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
+                        Case eSynchMode.First
+                            X(i) += Diff
+                        Case eSynchMode.Hour
+                            X(i) += Math.Round(Diff * 24) / 24
+                        Case eSynchMode.Day
+                            X(i) += Math.Round(Diff)
+                        Case eSynchMode.Week
+                            X(i) += Math.Round(Diff / 7) * 7
+                        Case eSynchMode.Month
+                            X(i) = DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
+                        Case eSynchMode.Year
+                            X(i) = DateAdd(DateInterval.Year, DateDiff(DateInterval.Year, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
                     End Select
                 Next
-                Series(n).X = X
+                Series(n).X.CopyDataIn(X)
                 GraphSettings1(n).XOffset = X(0) - sOriginalData(n).XData(0)
             Next
             ZoomInit()
@@ -206,12 +270,16 @@ Partial Public Class RoChart
 
     ''' <summary>Puts every graph back on its original X values.</summary>
     Public Sub SynchReset()
-        If sOriginalData Is Nothing Then Exit Sub
-        For n As Integer = 0 To sOriginalData.Length - 1
-            Series(n).X = CType(sOriginalData(n).XData.Clone(), Double())
-            GraphSettings1(n).XOffset = 0
-        Next
-        ZoomInit()
+        Try
+            If sOriginalData Is Nothing Then Exit Sub
+            For n As Integer = 0 To sOriginalData.Length - 1
+                Series(n).X.CopyDataIn(sOriginalData(n).XData)
+                GraphSettings1(n).XOffset = 0
+            Next
+            ZoomInit()
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
 #End Region
@@ -225,28 +293,38 @@ Partial Public Class RoChart
     ''' </summary>
     Public Sub ScaleManual(ByVal Manual As Boolean)
         Dim Boxes() As TextBox = {txtScaleY1Min, txtScaleY1Max, txtScaleY2Min, txtScaleY2Max}
-        If Manual Then
-            If Settings.ManualScale Then
-                ChartArea.AxisY.Min = Settings.Y1Min : ChartArea.AxisY.Max = Settings.Y1Max
-                ChartArea.AxisY2.Min = Settings.Y2Min : ChartArea.AxisY2.Max = Settings.Y2Max
+        Try
+            ScaleManually = Manual
+            If Manual Then
+                If Settings.ManualScale Then
+                    ChartArea.AxisY.Min = Settings.Y1Min
+                    ChartArea.AxisY.Max = Settings.Y1Max
+                    ChartArea.AxisY2.Min = Settings.Y2Min
+                    ChartArea.AxisY2.Max = Settings.Y2Max
+                Else
+                    ChartArea.AxisY.Min = ChartArea.AxisY.Min
+                    ChartArea.AxisY.Max = ChartArea.AxisY.Max
+                    ChartArea.AxisY2.Min = ChartArea.AxisY2.Min
+                    ChartArea.AxisY2.Max = ChartArea.AxisY2.Max
+                End If
             Else
-                ChartArea.AxisY.Min = ChartArea.AxisY.Min : ChartArea.AxisY.Max = ChartArea.AxisY.Max
-                ChartArea.AxisY2.Min = ChartArea.AxisY2.Min : ChartArea.AxisY2.Max = ChartArea.AxisY2.Max
+                ChartArea.AxisY.AutoMin = True
+                ChartArea.AxisY.AutoMax = True
+                ChartArea.AxisY2.AutoMin = True
+                ChartArea.AxisY2.AutoMax = True
             End If
-        Else
-            ChartArea.AxisY.AutoMin = True : ChartArea.AxisY.AutoMax = True
-            ChartArea.AxisY2.AutoMin = True : ChartArea.AxisY2.AutoMax = True
-        End If
-        For Each Box As TextBox In Boxes
-            Box.Visible = Manual
-        Next
-        PlaceScaleBoxes()
-        Me.Invalidate()
+            For Each Box As TextBox In Boxes
+                Box.Visible = Manual
+            Next
+            PlaceScaleBoxes()
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     ''' <summary>Puts the limit boxes at the ends of the Y axes and shows the current limits.</summary>
     Private Sub PlaceScaleBoxes()
-        Dim r As Rectangle = PlotRectangle()
+        Dim r As Rectangle = PlotAreaBounds()
         txtScaleY1Max.Location = New Point(r.Left - txtScaleY1Max.Width - 2, r.Top)
         txtScaleY1Min.Location = New Point(r.Left - txtScaleY1Min.Width - 2, r.Bottom - txtScaleY1Min.Height)
         txtScaleY2Max.Location = New Point(r.Right + 2, r.Top)
@@ -263,14 +341,14 @@ Partial Public Class RoChart
 
     ''' <summary>The value entered in a box fixes that limit.</summary>
     Private Sub ScaleBox_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles txtScaleY1Min.Leave, txtScaleY1Max.Leave, txtScaleY2Min.Leave, txtScaleY2Max.Leave
+        Dim Value As Double
         If Not sender.Visible Then Exit Sub
-        Dim Value As Double = Val(sender.Text.Replace(",", "."))
+        Value = Val(sender.Text.Replace(",", "."))
         If sender Is txtScaleY1Min Then ChartArea.AxisY.Min = Value
         If sender Is txtScaleY1Max Then ChartArea.AxisY.Max = Value
         If sender Is txtScaleY2Min Then ChartArea.AxisY2.Min = Value
         If sender Is txtScaleY2Max Then ChartArea.AxisY2.Max = Value
         PlaceScaleBoxes()
-        Me.Invalidate()
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
@@ -288,25 +366,35 @@ Partial Public Class RoChart
     ''' attached to the first series of group 0 and 1.
     ''' </summary>
     Public Sub ReadLabels(ByVal Lines() As String)
+        Dim Lbl As Label = Nothing
+        Dim Key As String
+        Dim Value As String
+        Dim Index As Integer
+
         Try
-            Dim Lbl As Label = Nothing
             For Each Line As String In Lines
-                If Line Is Nothing OrElse Line.IndexOf("=") < 0 Then Continue For
-                Dim Key As String = Line.Substring(0, Line.IndexOf("="))
-                Dim Value As String = Line.Substring(Line.IndexOf("=") + 1)
+                If Line Is Nothing Then Continue For
+                If Line.IndexOf("=") < 0 Then Continue For
+                Key = Line.Substring(0, Line.IndexOf("="))
+                Value = Line.Substring(Line.IndexOf("=") + 1)
                 Select Case Key
                     Case "Index"
-                        Lbl = New Label
-                        Dim Index As Integer = CInt(Value)
-                        Lbl.AttachMethodData.GroupIndex = If(Index = -2 Or Index = 1, 1, 0)
-                        Lbl.AttachMethodData.SeriesIndex = If(Index < 0, -1, 0)
-                    Case "Orientation" : Lbl.Compass = CType(CInt(Value), LabelCompassEnum)
-                    Case "Text" : Lbl.Text = Value
-                    Case "XPos" : Lbl.AttachMethodData.X = CDate(Value).ToOADate
+                        Lbl = ChartLabels.LabelsCollection.AddNewLabel()
+                        Lbl.AttachMethod = AttachMethodEnum.DataCoordinate
+                        Index = CInt(Value)
+                        Lbl.AttachMethodData.GroupIndex = 0
+                        If Index = -2 Or Index = 1 Then Lbl.AttachMethodData.GroupIndex = 1
+                        Lbl.AttachMethodData.SeriesIndex = 0
+                        If Index < 0 Then Lbl.AttachMethodData.SeriesIndex = -1
+                        NumberOfUserLabels = ChartLabels.LabelsCollection.Count
+                    Case "Orientation"
+                        Lbl.Compass = CType(CInt(Value), LabelCompassEnum)
+                    Case "Text"
+                        Lbl.Text = Value
+                    Case "XPos"
+                        Lbl.AttachMethodData.X = CDate(Value).ToOADate
                     Case "YPos"
                         Lbl.AttachMethodData.Y = CDbl(Value)
-                        ChartLabels.LabelsCollection.Add(Lbl)
-                        NumberOfUserLabels = ChartLabels.LabelsCollection.Count
                 End Select
             Next
             Me.Invalidate()

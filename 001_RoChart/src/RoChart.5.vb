@@ -10,7 +10,7 @@ Partial Public Class RoChart
 
     ''' <summary>Shows the roller line at the middle of the plot area.</summary>
     Private Sub ShowRoller()
-        Dim r As Rectangle = PlotRectangle()
+        Dim r As Rectangle = PlotAreaBounds()
         RollerXPos = r.Left + r.Width \ 2
         Me.Invalidate()
     End Sub
@@ -22,10 +22,17 @@ Partial Public Class RoChart
     ''' <summary>Y value of graph n at X: the last sample at or before X, Nothing outside its data or in a gap.</summary>
     Private Function ValueAt(ByVal n As Integer, ByVal X As Double) As Object
         Dim s As ChartDataSeries = Series(n)
+        Dim Hole As Double = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
         Dim Found As Object = Nothing
+        Dim Y As Double
         For i As Integer = 0 To s.X.Length - 1
             If s.X(i) > X Then Exit For
-            Found = If(s.Y(i) = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole, Nothing, CObj(s.Y(i)))
+            Y = s.Y(i)
+            If Y = Hole Then
+                Found = Nothing
+            Else
+                Found = Y
+            End If
         Next
         Return Found
     End Function
@@ -40,6 +47,7 @@ Partial Public Class RoChart
         Dim Group As ChartGroup = ChartGroups(GraphSettings1(n).YAxis)
         Dim Best As Double = Double.MaxValue
         Dim x0, y0, x1, y1 As Integer
+        Dim dx, dy, t As Double
         Dim HasPrevious As Boolean = False
         For i As Integer = 0 To s.X.Length - 1
             If s.Y(i) = Group.ChartData.Hole Then
@@ -47,12 +55,17 @@ Partial Public Class RoChart
                 Continue For
             End If
             Group.DataCoordToCoord(s.X(i), s.Y(i), x1, y1)
-            If Not HasPrevious Then x0 = x1 : y0 = y1
-            Dim dx As Double = x1 - x0, dy As Double = y1 - y0
-            Dim t As Double = 0
+            If Not HasPrevious Then
+                x0 = x1
+                y0 = y1
+            End If
+            dx = x1 - x0
+            dy = y1 - y0
+            t = 0
             If dx <> 0 Or dy <> 0 Then t = Math.Max(0, Math.Min(1, ((px - x0) * dx + (py - y0) * dy) / (dx * dx + dy * dy)))
             Best = Math.Min(Best, Math.Sqrt((x0 + t * dx - px) ^ 2 + (y0 + t * dy - py) ^ 2))
-            x0 = x1 : y0 = y1
+            x0 = x1
+            y0 = y1
             HasPrevious = True
         Next
         Return Best
@@ -62,27 +75,31 @@ Partial Public Class RoChart
     Private Function GraphAt(ByVal px As Integer, ByVal py As Integer) As Integer
         Dim Found As Integer = -1
         Dim Best As Double = SELECT_GRAPH_DIST
+        Dim d As Double
         For n As Integer = 0 To GraphCount() - 1
-            If Not Series(n).Visible Then Continue For
-            Dim d As Double = GraphDistance(n, px, py)
-            If d <= Best Then Best = d : Found = n
+            If IsShown(n) Then
+                d = GraphDistance(n, px, py)
+                If d <= Best Then
+                    Best = d
+                    Found = n
+                End If
+            End If
         Next
         Return Found
     End Function
 
     ''' <summary>The label whose text lies at (px, py), else -1.</summary>
     Private Function LabelAt(ByVal px As Integer, ByVal py As Integer) As Integer
-        Using gr As Graphics = Me.CreateGraphics()
-            For i As Integer = ChartLabels.LabelsCollection.Count - 1 To 0 Step -1
-                If ChartLabels(i).Bounds(Me, gr).Contains(px, py) Then Return i
-            Next
-        End Using
+        For i As Integer = ChartLabels.LabelsCollection.Count - 1 To 0 Step -1
+            If New Rectangle(ChartLabels(i).Location, ChartLabels(i).Size).Contains(px, py) Then Return i
+        Next
         Return -1
     End Function
 
     Private Sub SelectAt(ByVal px As Integer, ByVal py As Integer)
         SelectedLabel = LabelAt(px, py)
-        SelectedGraph = If(SelectedLabel >= 0, -1, GraphAt(px, py))
+        SelectedGraph = -1
+        If SelectedLabel < 0 Then SelectedGraph = GraphAt(px, py)
         For n As Integer = 0 To GraphCount() - 1
             GraphSettings1(n).IsSelected = (n = SelectedGraph)
         Next
@@ -91,17 +108,25 @@ Partial Public Class RoChart
 
     ''' <summary>Attaches the selected label to the point of the graph nearest to (px, py).</summary>
     Private Sub AttachLabelAt(ByVal px As Integer, ByVal py As Integer)
-        ClickEventMode = eClickEvent.SelectGraph
-        Dim n As Integer = GraphAt(px, py)
-        If n < 0 Or SelectedLabel < 0 Then Exit Sub
+        Dim n As Integer
         Dim x, y As Double
+        Dim Value As Object
+        Dim Lbl As Label
+
+        ClickEventMode = eClickEvent.SelectGraph
+        n = GraphAt(px, py)
+        If n < 0 Or SelectedLabel < 0 Then Exit Sub
         ChartGroups(GraphSettings1(n).YAxis).CoordToDataCoord(px, py, x, y)
-        Dim Value As Object = ValueAt(n, x)
-        Dim Lbl As Label = ChartLabels(SelectedLabel)
+        Value = ValueAt(n, x)
+        Lbl = ChartLabels(SelectedLabel)
         Lbl.AttachMethodData.GroupIndex = GraphSettings1(n).YAxis
         Lbl.AttachMethodData.SeriesIndex = GraphSettings1(n).SeriesIndex
         Lbl.AttachMethodData.X = x
-        Lbl.AttachMethodData.Y = If(Value Is Nothing, y, CDbl(Value))
+        If Value Is Nothing Then
+            Lbl.AttachMethodData.Y = y
+        Else
+            Lbl.AttachMethodData.Y = CDbl(Value)
+        End If
         Me.Invalidate()
         RaiseEvent LabelChanged()
     End Sub
@@ -113,8 +138,10 @@ Partial Public Class RoChart
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         Try
-            XPos1 = e.X : YPos1 = e.Y
-            XPos2 = e.X : YPos2 = e.Y
+            XPos1 = e.X
+            YPos1 = e.Y
+            XPos2 = e.X
+            YPos2 = e.Y
             If e.Button = MouseButtons.Left And ClickEventMode = eClickEvent.AttachLabel Then
                 AttachLabelAt(e.X, e.Y)
             ElseIf CurrentUtil = eUtil.Selector Then
@@ -133,7 +160,8 @@ Partial Public Class RoChart
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
         MyBase.OnMouseMove(e)
         If ZoomStatus = eDrawRectangle.ACTIVE Then
-            XPos2 = e.X : YPos2 = e.Y
+            XPos2 = e.X
+            YPos2 = e.Y
             Me.Invalidate()
         ElseIf CurrentUtil = eUtil.Roller Then
             RollerXPos = e.X
@@ -143,13 +171,16 @@ Partial Public Class RoChart
 
     ''' <summary>The magnifier zooms to the rectangle drawn, on X, Y and Y2.</summary>
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        Dim View As clZoom.View
         MyBase.OnMouseUp(e)
         Try
             If ZoomStatus <> eDrawRectangle.ACTIVE Then Exit Sub
             ZoomStatus = eDrawRectangle.INACTIVE
-            XPos2 = e.X : YPos2 = e.Y
+            XPos2 = e.X
+            YPos2 = e.Y
             If Math.Abs(XPos2 - XPos1) > 3 And Math.Abs(YPos2 - YPos1) > 3 Then
-                Dim View As New clZoom.View With {.Auto = {False, False, False}}
+                View = New clZoom.View
+                View.Auto = New Boolean() {False, False, False}
                 ChartGroups.Group0.CoordToDataCoord(Math.Min(XPos1, XPos2), Math.Max(YPos1, YPos2), View.Min(0), View.Min(1))
                 ChartGroups.Group0.CoordToDataCoord(Math.Max(XPos1, XPos2), Math.Min(YPos1, YPos2), View.Max(0), View.Max(1))
                 ChartGroups.Group1.CoordToDataCoord(Math.Min(XPos1, XPos2), Math.Max(YPos1, YPos2), View.Min(0), View.Min(2))
@@ -167,52 +198,73 @@ Partial Public Class RoChart
 
 #Region "Paint"
 
-    ''' <summary>Draws the selected graph, the zoom rectangle and the roller with its values.</summary>
+    ''' <summary>Draws the selected graph (when shown), the zoom rectangle and the roller with its values.</summary>
     Private Sub RoChart_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
+        Dim gr As Graphics = e.Graphics
+        Dim r As Rectangle
         Try
-            Dim gr As Graphics = e.Graphics
-            Dim r As Rectangle = PlotRectangle()
+            r = PlotAreaBounds()
             If SelectedGraph >= 0 And SelectedGraph < GraphCount() Then
-                Dim s As ChartDataSeries = Series(SelectedGraph)
-                Dim Group As ChartGroup = ChartGroups(GraphSettings1(SelectedGraph).YAxis)
-                Using p As Pen = NewPen(Settings.SelectedStyle)
-                    Dim Points As New List(Of Point)
-                    For i As Integer = 0 To s.X.Length
-                        If i = s.X.Length OrElse s.Y(i) = Group.ChartData.Hole Then
-                            If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
-                            Points.Clear()
-                        Else
-                            Dim px, py As Integer
-                            Group.DataCoordToCoord(s.X(i), s.Y(i), px, py)
-                            Points.Add(New Point(px, py))
-                        End If
-                    Next
-                End Using
+                If IsShown(SelectedGraph) Then DrawSelectedGraph(gr, r)
             End If
             If ZoomStatus = eDrawRectangle.ACTIVE Then
                 Using p As Pen = NewPen(Settings.RectangleStyle)
                     gr.DrawRectangle(p, Math.Min(XPos1, XPos2), Math.Min(YPos1, YPos2), Math.Abs(XPos2 - XPos1), Math.Abs(YPos2 - YPos1))
                 End Using
             End If
-            If CurrentUtil = eUtil.Roller And RollerXPos >= r.Left And RollerXPos <= r.Right Then
-                Using p As Pen = NewPen(Settings.RollerStyle)
-                    gr.DrawLine(p, RollerXPos, r.Top, RollerXPos, r.Bottom)
-                End Using
-                Dim x, y As Double
-                ChartGroups.Group0.CoordToDataCoord(RollerXPos, r.Top, x, y)
-                Dim Text As String = Format(Date.FromOADate(x), "g")
-                For n As Integer = 0 To GraphCount() - 1
-                    Dim Value As Object = If(Series(n).Visible, ValueAt(n, x), Nothing)
-                    If Value IsNot Nothing Then Text &= vbCrLf & GraphSettings1(n).Name & ": " & Format(Value, "0.0#") & " " & GraphSettings1(n).Unit
-                Next
-                Dim Size As SizeF = gr.MeasureString(Text, Me.Font)
-                Dim Left As Single = If(RollerXPos + 4 + Size.Width > r.Right, RollerXPos - 4 - Size.Width, RollerXPos + 4)
-                gr.FillRectangle(Brushes.White, Left, r.Top + 2, Size.Width, Size.Height)
-                gr.DrawString(Text, Me.Font, Brushes.Black, Left, r.Top + 2)
-            End If
+            If CurrentUtil = eUtil.Roller And RollerXPos >= r.Left And RollerXPos <= r.Right Then DrawRoller(gr, r)
         Catch ex As Exception
             RaiseEvent RoChartException(ex.Message, ex.StackTrace)
         End Try
+    End Sub
+
+    ''' <summary>The selected graph in SelectedStyle, inside the plot area.</summary>
+    Private Sub DrawSelectedGraph(ByVal gr As Graphics, ByVal r As Rectangle)
+        Dim s As ChartDataSeries = Series(SelectedGraph)
+        Dim Group As ChartGroup = ChartGroups(GraphSettings1(SelectedGraph).YAxis)
+        Dim Points As New List(Of Point)
+        Dim px, py As Integer
+        Dim OldClip As Region = gr.Clip
+        gr.SetClip(r)
+        Using p As Pen = NewPen(Settings.SelectedStyle)
+            For i As Integer = 0 To s.X.Length
+                If i = s.X.Length Then
+                    If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
+                ElseIf s.Y(i) = Group.ChartData.Hole Then
+                    If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
+                    Points.Clear()
+                Else
+                    Group.DataCoordToCoord(s.X(i), s.Y(i), px, py)
+                    Points.Add(New Point(px, py))
+                End If
+            Next
+        End Using
+        gr.Clip = OldClip
+    End Sub
+
+    ''' <summary>The roller line with the date and the value of each shown graph at it.</summary>
+    Private Sub DrawRoller(ByVal gr As Graphics, ByVal r As Rectangle)
+        Dim x, y As Double
+        Dim Text As String
+        Dim Value As Object
+        Dim Size As SizeF
+        Dim Left As Single
+        Using p As Pen = NewPen(Settings.RollerStyle)
+            gr.DrawLine(p, RollerXPos, r.Top, RollerXPos, r.Bottom)
+        End Using
+        ChartGroups.Group0.CoordToDataCoord(RollerXPos, r.Top, x, y)
+        Text = Format(Date.FromOADate(x), "g")
+        For n As Integer = 0 To GraphCount() - 1
+            If IsShown(n) Then
+                Value = ValueAt(n, x)
+                If Value IsNot Nothing Then Text &= vbCrLf & GraphSettings1(n).Name & ": " & Format(Value, "0.0#") & " " & GraphSettings1(n).Unit
+            End If
+        Next
+        Size = gr.MeasureString(Text, Me.Font)
+        Left = RollerXPos + 4
+        If RollerXPos + 4 + Size.Width > r.Right Then Left = RollerXPos - 4 - Size.Width
+        gr.FillRectangle(Brushes.White, Left, r.Top + 2, Size.Width, Size.Height)
+        gr.DrawString(Text, Me.Font, Brushes.Black, Left, r.Top + 2)
     End Sub
 
     Private Shared Function NewPen(ByVal Style As LineStyle) As Pen
@@ -225,45 +277,60 @@ Partial Public Class RoChart
 
 #Region "Context menu"
 
+    ''' <summary>The label orientations in the order of the orientation menu.</summary>
+    Private Shared ReadOnly Orientations() As LabelCompassEnum = {LabelCompassEnum.North, LabelCompassEnum.NorthEast, LabelCompassEnum.East,
+        LabelCompassEnum.SouthEast, LabelCompassEnum.South, LabelCompassEnum.SouthWest, LabelCompassEnum.West, LabelCompassEnum.NorthWest}
+
     ''' <summary>Fills the menu with the texts of Txt, enabled and checked by what is selected.</summary>
     Private Sub ContextMenu1_Popup(ByVal sender As Object, ByVal e As EventArgs) Handles ContextMenu1.Popup
         Dim Graph As Boolean = SelectedGraph >= 0 And SelectedGraph < GraphCount()
         Dim Lbl As Boolean = SelectedLabel >= 0 And SelectedLabel < ChartLabels.LabelsCollection.Count
-        Dim Orientations() As MenuItem = {MenuItemLabelNorth, MenuItemLabelNorthEast, MenuItemLabelEast, MenuItemLabelSouthEast,
+        Dim OrientationItems() As MenuItem = {MenuItemLabelNorth, MenuItemLabelNorthEast, MenuItemLabelEast, MenuItemLabelSouthEast,
             MenuItemLabelSouth, MenuItemLabelSouthWest, MenuItemLabelWest, MenuItemLabelNorthWest}
         Dim Names() As String = {"N", "NE", "E", "SE", "S", "SW", "W", "NW"}
 
-        ContextMenu1.MenuItems.Clear()
-        MenuItemLabelOrientation.MenuItems.Clear()
-        MenuItemDefaultView.Text = Txt.txtDefaultView
-        MenuItemShowRoller.Text = Txt.txtShowRoller
-        MenuItemShowRoller.Checked = CurrentUtil = eUtil.Roller
-        MenuItemHideGraph.Text = Txt.txtShowGraph
-        MenuItemHideGraph.Enabled = Graph
-        MenuItemHideGraph.Checked = Graph AndAlso Series(SelectedGraph).Visible
-        MenuItemShowExclusive.Text = Txt.txtShowExclusive
-        MenuItemShowExclusive.Enabled = Graph
-        MenuItemShowAll.Text = Txt.txtShowAll
-        MenuItemShowAlarm.Text = Txt.txtShowAlarmZone
-        MenuItemShowAlarm.Enabled = Graph AndAlso GraphSettings1(SelectedGraph).AlertEnable
-        MenuItemShowAlarm.Checked = Graph AndAlso GraphSettings1(SelectedGraph).ShowAlert
-        MenuItemAddLabel.Text = Txt.txtAddLabel
-        MenuItemAttachLabel.Text = Txt.txtAttachLabel
-        MenuItemEditLabel.Text = Txt.txtEditLabel
-        MenuItemDeleteLabel.Text = Txt.txtDeleteLabel
-        MenuItemLabelOrientation.Text = Txt.txtLabelOrientation
-        For Each Item As MenuItem In {MenuItemAttachLabel, MenuItemEditLabel, MenuItemDeleteLabel, MenuItemLabelOrientation}
-            Item.Enabled = Lbl
-        Next
-        For i As Integer = 0 To 7
-            Orientations(i).Text = Names(i)
-            Orientations(i).RadioCheck = True
-            Orientations(i).Checked = Lbl AndAlso ChartLabels(SelectedLabel).Compass = i
-            MenuItemLabelOrientation.MenuItems.Add(Orientations(i))
-        Next
-        ContextMenu1.MenuItems.AddRange({MenuItemDefaultView, MenuItemShowRoller, New MenuItem("-"), MenuItemHideGraph,
-            MenuItemShowExclusive, MenuItemShowAll, MenuItemShowAlarm, New MenuItem("-"), MenuItemAddLabel, MenuItemAttachLabel,
-            MenuItemEditLabel, MenuItemDeleteLabel, MenuItemLabelOrientation})
+        Try
+            ContextMenu1.MenuItems.Clear()
+            MenuItemLabelOrientation.MenuItems.Clear()
+            MenuItemDefaultView.Text = Txt.txtDefaultView
+            MenuItemShowRoller.Text = Txt.txtShowRoller
+            MenuItemShowRoller.Checked = CurrentUtil = eUtil.Roller
+            MenuItemHideGraph.Text = Txt.txtShowGraph
+            MenuItemHideGraph.Enabled = Graph
+            MenuItemHideGraph.Checked = False
+            MenuItemShowExclusive.Text = Txt.txtShowExclusive
+            MenuItemShowExclusive.Enabled = Graph
+            MenuItemShowAll.Text = Txt.txtShowAll
+            MenuItemShowAlarm.Text = Txt.txtShowAlarmZone
+            MenuItemShowAlarm.Enabled = False
+            MenuItemShowAlarm.Checked = False
+            If Graph Then
+                MenuItemHideGraph.Checked = IsShown(SelectedGraph)
+                MenuItemShowAlarm.Enabled = GraphSettings1(SelectedGraph).AlertEnable
+                MenuItemShowAlarm.Checked = GraphSettings1(SelectedGraph).ShowAlert
+            End If
+            MenuItemAddLabel.Text = Txt.txtAddLabel
+            MenuItemAttachLabel.Text = Txt.txtAttachLabel
+            MenuItemEditLabel.Text = Txt.txtEditLabel
+            MenuItemDeleteLabel.Text = Txt.txtDeleteLabel
+            MenuItemLabelOrientation.Text = Txt.txtLabelOrientation
+            MenuItemAttachLabel.Enabled = Lbl
+            MenuItemEditLabel.Enabled = Lbl
+            MenuItemDeleteLabel.Enabled = Lbl
+            MenuItemLabelOrientation.Enabled = Lbl
+            For i As Integer = 0 To 7
+                OrientationItems(i).Text = Names(i)
+                OrientationItems(i).RadioCheck = True
+                OrientationItems(i).Checked = False
+                If Lbl Then OrientationItems(i).Checked = ChartLabels(SelectedLabel).Compass = Orientations(i)
+                MenuItemLabelOrientation.MenuItems.Add(OrientationItems(i))
+            Next
+            ContextMenu1.MenuItems.AddRange(New MenuItem() {MenuItemDefaultView, MenuItemShowRoller, New MenuItem("-"), MenuItemHideGraph,
+                MenuItemShowExclusive, MenuItemShowAll, MenuItemShowAlarm, New MenuItem("-"), MenuItemAddLabel, MenuItemAttachLabel,
+                MenuItemEditLabel, MenuItemDeleteLabel, MenuItemLabelOrientation})
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     Private Sub MenuItemDefaultView_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemDefaultView.Click
@@ -271,32 +338,56 @@ Partial Public Class RoChart
     End Sub
 
     Private Sub MenuItemShowRoller_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowRoller.Click
-        Util = If(CurrentUtil = eUtil.Roller, eUtil.Selector, eUtil.Roller)
+        If CurrentUtil = eUtil.Roller Then
+            Util = eUtil.Selector
+        Else
+            Util = eUtil.Roller
+        End If
     End Sub
 
     Private Sub SetVisible(ByVal n As Integer, ByVal State As GraphSettings.eVisibleState)
         GraphSettings1(n).VisibleState = State
-        Series(n).Visible = State <> GraphSettings.eVisibleState.Unvisible
+        If State = GraphSettings.eVisibleState.Unvisible Then
+            Series(n).Display = SeriesDisplayEnum.Exclude
+        Else
+            Series(n).Display = SeriesDisplayEnum.Show
+        End If
         UpdateAlarmZone(n)
     End Sub
 
     Private Sub MenuItemHideGraph_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemHideGraph.Click
-        SetVisible(SelectedGraph, If(Series(SelectedGraph).Visible, GraphSettings.eVisibleState.Unvisible, GraphSettings.eVisibleState.Visible))
+        If IsShown(SelectedGraph) Then
+            SetVisible(SelectedGraph, GraphSettings.eVisibleState.Unvisible)
+        Else
+            SetVisible(SelectedGraph, GraphSettings.eVisibleState.Visible)
+        End If
         Me.Invalidate()
     End Sub
 
     Private Sub MenuItemShowExclusive_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowExclusive.Click
         For n As Integer = 0 To GraphCount() - 1
-            SetVisible(n, If(n = SelectedGraph, GraphSettings.eVisibleState.ExclusiveVisible, GraphSettings.eVisibleState.Unvisible))
+            If n = SelectedGraph Then
+                SetVisible(n, GraphSettings.eVisibleState.ExclusiveVisible)
+            Else
+                SetVisible(n, GraphSettings.eVisibleState.Unvisible)
+            End If
         Next
         Me.Invalidate()
     End Sub
 
     ''' <summary>Shows every graph that has data (a table's empty channel slots stay hidden).</summary>
     Private Sub MenuItemShowAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowAll.Click
+        Dim Hole As Double
+        Dim s As ChartDataSeries
         For n As Integer = 0 To GraphCount() - 1
-            Dim Hole As Double = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
-            If Series(n).Y.Any(Function(v) v <> Hole) Then SetVisible(n, GraphSettings.eVisibleState.Visible)
+            Hole = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
+            s = Series(n)
+            For i As Integer = 0 To s.Y.Length - 1
+                If s.Y(i) <> Hole Then
+                    SetVisible(n, GraphSettings.eVisibleState.Visible)
+                    Exit For
+                End If
+            Next
         Next
         Me.Invalidate()
     End Sub
@@ -304,18 +395,26 @@ Partial Public Class RoChart
     Private Sub MenuItemShowAlarm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowAlarm.Click
         GraphSettings1(SelectedGraph).ShowAlert = Not GraphSettings1(SelectedGraph).ShowAlert
         UpdateAlarmZone(SelectedGraph)
-        Me.Invalidate()
     End Sub
 
     ''' <summary>Adds a label with the default text at the clicked point and opens its editor.</summary>
     Private Sub MenuItemAddLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemAddLabel.Click
-        Dim Lbl As Label = ChartLabels.LabelsCollection.AddNewLabel()
-        ChartGroups.Group0.CoordToDataCoord(XPos1, YPos1, Lbl.AttachMethodData.X, Lbl.AttachMethodData.Y)
-        Lbl.Text = Txt.txtLabelDefaultText
-        NumberOfUserLabels = ChartLabels.LabelsCollection.Count
-        SelectedLabel = NumberOfUserLabels - 1
-        RaiseEvent LabelChanged()
-        MenuItemEditLabel_Click(sender, e)
+        Dim Lbl As Label
+        Dim x, y As Double
+        Try
+            Lbl = ChartLabels.LabelsCollection.AddNewLabel()
+            Lbl.AttachMethod = AttachMethodEnum.DataCoordinate
+            ChartGroups.Group0.CoordToDataCoord(XPos1, YPos1, x, y)
+            Lbl.AttachMethodData.X = x
+            Lbl.AttachMethodData.Y = y
+            Lbl.Text = Txt.txtLabelDefaultText
+            NumberOfUserLabels = ChartLabels.LabelsCollection.Count
+            SelectedLabel = NumberOfUserLabels - 1
+            RaiseEvent LabelChanged()
+            MenuItemEditLabel_Click(sender, e)
+        Catch ex As Exception
+            RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+        End Try
     End Sub
 
     Private Sub MenuItemAttachLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemAttachLabel.Click
@@ -324,11 +423,9 @@ Partial Public Class RoChart
 
     ''' <summary>Opens the editor over the selected label.</summary>
     Private Sub MenuItemEditLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemEditLabel.Click
-        Using gr As Graphics = Me.CreateGraphics()
-            Dim b As RectangleF = ChartLabels(SelectedLabel).Bounds(Me, gr)
-            txtLabelEditor.SetBounds(CInt(b.X), CInt(b.Y), Math.Max(120, CInt(b.Width) + 20), txtLabelEditor.Height)
-        End Using
-        txtLabelEditor.Text = ChartLabels(SelectedLabel).Text
+        Dim Lbl As Label = ChartLabels(SelectedLabel)
+        txtLabelEditor.SetBounds(Lbl.Location.X, Lbl.Location.Y, Math.Max(120, Lbl.Size.Width + 20), txtLabelEditor.Height)
+        txtLabelEditor.Text = Lbl.Text
         txtLabelEditor.Visible = True
         txtLabelEditor.Focus()
         txtLabelEditor.SelectAll()
@@ -340,7 +437,6 @@ Partial Public Class RoChart
             ChartLabels(SelectedLabel).Text = txtLabelEditor.Text
             txtLabelEditor.Visible = False
             RaiseEvent LabelChanged()
-            Me.Invalidate()
         ElseIf e.KeyCode = Keys.Escape Then
             txtLabelEditor.Visible = False
         End If
@@ -351,15 +447,13 @@ Partial Public Class RoChart
         NumberOfUserLabels = ChartLabels.LabelsCollection.Count
         SelectedLabel = -1
         RaiseEvent LabelChanged()
-        Me.Invalidate()
     End Sub
 
     Private Sub MenuItemLabelOrientation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemLabelNorth.Click,
             MenuItemLabelNorthEast.Click, MenuItemLabelEast.Click, MenuItemLabelSouthEast.Click, MenuItemLabelSouth.Click,
             MenuItemLabelSouthWest.Click, MenuItemLabelWest.Click, MenuItemLabelNorthWest.Click
-        ChartLabels(SelectedLabel).Compass = CType(MenuItemLabelOrientation.MenuItems.IndexOf(sender), LabelCompassEnum)
+        ChartLabels(SelectedLabel).Compass = Orientations(MenuItemLabelOrientation.MenuItems.IndexOf(sender))
         RaiseEvent LabelChanged()
-        Me.Invalidate()
     End Sub
 
 #End Region
