@@ -29,6 +29,20 @@ Public Class Dialogs
         Next
     End Sub
 
+    ''' <summary>Every control inside Parent, at any depth.</summary>
+    Public Shared Function Controls(Parent As Control) As IEnumerable(Of Control)
+        Return Parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+    ''' <summary>An Answer for a save dialog: types Path as the file name and clicks Save.</summary>
+    Public Shared Function SaveAs(Path As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Controls(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = Path
+                   Controls(f).OfType(Of Button).Single(Function(b) b.Text = "Save").PerformClick()
+                   Return True
+               End Function
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Tmr.Stop()
     End Sub

@@ -90,10 +90,10 @@ Public Class PrintTests
             Row = String.Join(" ", Visible.Items(7).SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text))
             Using Boxes As New Dialogs()
                 Boxes.Answer = Function(f)
-                                   Dim Selection = Controls(f).OfType(Of RadioButton).Single(Function(r) r.Text = "&Selection")
+                                   Dim Selection = Dialogs.Controls(f).OfType(Of RadioButton).Single(Function(r) r.Text = "&Selection")
                                    Offered = Selection.Enabled
                                    Selection.Checked = True
-                                   Controls(f).OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
+                                   Dialogs.Controls(f).OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
                                    Return True
                                End Function
                 Invoke(frm, "PrintTable")
@@ -111,9 +111,5 @@ Public Class PrintTests
         Assert.Equal({"0005", "0006", "0007", "0008"}, Lines.Select(Function(l) l.Substring(0, 4)).ToArray())
         Assert.Equal("0008 " & Row, Text.RegularExpressions.Regex.Replace(Lines(3).Trim(), "\s+", " "))
     End Sub
-
-    Private Shared Function Controls(Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
-    End Function
 
 End Class

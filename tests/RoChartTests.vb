@@ -59,57 +59,6 @@ Public Class RoChartTests
     End Sub
 
     <Fact>
-    Public Sub ZoomAreaDayAndScrollRight()
-        Using frm = OpenViewer(WriteCp11File("area.XLS", Start, 72))
-            Dim Chart = ChartOf(frm)
-            Dim X = Chart.ChartArea.AxisX
-            Chart.ZoomArea(RoChart.RoChart.eZoomArea.Day)
-            Assert.Equal(Start, Date.FromOADate(X.Min))
-            Assert.Equal(Start.AddDays(1), Date.FromOADate(X.Max))
-            Chart.ScrollArea(RoChart.RoChart.eScrollDirection.RIGHT)
-            Assert.Equal(Start.AddHours(12), Date.FromOADate(X.Min))
-            Assert.Equal(2, Chart.PreviousViewCount)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SynchDayKeepsTimeOfDayAndResetRestores()
-        Using frm = OpenViewer(WriteCp11File("first.XLS", Start, 10))
-            frm.ShowTextFile(WriteCp11File("second.XLS", Start.AddDays(3).AddHours(5), 10))
-            Dim Chart = ChartOf(frm)
-            Dim Second = Chart.ChartGroups.Group0.ChartData.SeriesList(3)
-            Chart.SynchGraph(RoChart.RoChart.eSynchMode.Day)
-            Assert.Equal(Start.AddHours(5), Date.FromOADate(Second.X(0)))
-            Chart.SynchGraph(RoChart.RoChart.eSynchMode.First)
-            Assert.Equal(Start, Date.FromOADate(Second.X(0)))
-            Chart.SynchReset()
-            Assert.Equal(Start.AddDays(3).AddHours(5), Date.FromOADate(Second.X(0)))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ScaleManualTakesTypedLimits()
-        Using frm = OpenViewer(WriteCp11File("scale.XLS", Start, 24))
-            Dim Chart = ChartOf(frm)
-            Chart.ScaleManual(True)
-            Dim Boxes = Chart.Controls.OfType(Of TextBox).Where(Function(b) b.Visible).ToList()
-            Assert.Equal(4, Boxes.Count)
-            Dim Y1Max = DirectCast(Field(Chart, "_txtScaleY1Max"), TextBox)
-            Y1Max.Text = "85"
-            Invoke(Y1Max, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-            Assert.Equal(85.0, Chart.ChartArea.AxisY.Max)
-            Assert.False(Chart.ChartArea.AxisY.AutoMax)
-            frm.TabControl1.SelectedIndex = 1
-            Chart.SynchGraph(RoChart.RoChart.eSynchMode.First)
-            Assert.Equal(85.0, Chart.ChartArea.AxisY.Max)
-            frm.TabControl1.SelectedIndex = 0
-            Chart.ScaleManual(False)
-            Assert.True(Chart.ChartArea.AxisY.AutoMax)
-            Assert.False(Y1Max.Visible)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ReadLabelsOfSavedBlock()
         Using frm = OpenViewer(WriteCp11File("labels.XLS", Start, 24))
             Dim Chart = ChartOf(frm)

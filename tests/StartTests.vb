@@ -12,6 +12,35 @@ Public Class StartTests
             Assert.Equal("File", frm.DateiToolStripMenuItem.Text)
             Assert.Equal("Open", frm.ÖffnenToolStripMenuItem.Text)
             Assert.Equal({"CP11", "CL11", "HF1"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Assert.EndsWith("Manual/IN-E-SW21V1.pdf", Opened(Sub() frm.HelpToolStripMenuItem.PerformClick()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FileOpenListsDownloadsAndOpensViewer()
+        Dim Path = WriteCp11File("open.XLS", #3/1/2026 8:00:00 AM#, 5)
+        Dim Listed As String() = Nothing
+        Using frm As New SW21.frmAzDevices(), Boxes As New Dialogs()
+            frm.Show()
+            Boxes.Answer = Function(f)
+                               Dim Name = Dialogs.Controls(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1)
+                               Dim Open = Dialogs.Controls(f).OfType(Of Button).Single(Function(b) b.Text = "Open")
+                               If Listed Is Nothing Then
+                                   Name.Text = IO.Path.GetDirectoryName(Path)
+                                   Open.PerformClick()
+                                   Listed = {}
+                                   Return False
+                               End If
+                               Listed = Dialogs.Controls(f).OfType(Of ListView).Single().Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                               Name.Text = Path
+                               Open.PerformClick()
+                               Return True
+                           End Function
+            frm.ÖffnenToolStripMenuItem.PerformClick()
+            Assert.Contains("open.XLS", Listed)
+            Using Viewer = Application.OpenForms.OfType(Of SW21.frmViewData).Single()
+                Assert.Equal(Path, Viewer.TabControl1.TabPages(1).Text)
+            End Using
         End Using
     End Sub
 

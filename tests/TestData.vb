@@ -24,6 +24,29 @@ Public Module TestData
         Loop
     End Function
 
+    ''' <summary>Runs Open with a recording xdg-open first on the PATH; the file it was asked to open.</summary>
+    Public Function Opened(Open As Action) As String
+        Dim Dir = IO.Path.Combine(IO.Path.GetTempPath(), "opener")
+        Dim Log = IO.Path.Combine(Dir, "opened.txt")
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.Delete(Log)
+        IO.File.WriteAllText(IO.Path.Combine(Dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & Log & vbLf)
+        Process.Start("chmod", "+x " & IO.Path.Combine(Dir, "xdg-open")).WaitForExit()
+        Dim OldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", Dir & ":" & OldPath)
+        Try
+            Open()
+            Dim Deadline = Now.AddSeconds(10)
+            Do Until IO.File.Exists(Log) Or Now > Deadline
+                Threading.Thread.Sleep(100)
+            Loop
+            Threading.Thread.Sleep(200)
+            Return IO.File.ReadAllText(Log).Trim()
+        Finally
+            Environment.SetEnvironmentVariable("PATH", OldPath)
+        End Try
+    End Function
+
     Public Sub LoadProgramFiles()
         SW21.IniFile.ReadIniFile()
         SW21.Main.ReadLanguageFromResources()

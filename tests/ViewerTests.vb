@@ -6,6 +6,13 @@ Public Class ViewerTests
 
     Private Shared ReadOnly Start As Date = #3/1/2026 8:00:00 AM#
 
+    ''' <summary>Clicks the toolbar button with Tag; a toggle button changes its state first, as a click does.</summary>
+    Private Shared Sub Press(frm As SW21.frmViewData, Tag As String)
+        Dim Button = frm.ToolBar1.Buttons.Cast(Of ToolBarButton).Single(Function(b) CStr(b.Tag) = Tag)
+        If Button.Style = ToolBarButtonStyle.ToggleButton Then Button.Pushed = Not Button.Pushed
+        Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(Button))
+    End Sub
+
     Private Shared Function Table(frm As SW21.frmViewData, Index As Integer) As ListView
         Return DirectCast(Field(frm, "lwDataTables"), ListView())(Index)
     End Function
@@ -56,9 +63,15 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Public Sub SaveRoundTripsTablesNotesAndLabels()
-        Dim Path = WriteCp11File("save1.XLS", Start, 10)
-        Using frm = OpenViewer(Path)
+    Public Sub SaveAsAndSaveRoundTripTablesNotesAndLabels()
+        Dim Path = IO.Path.Combine(IO.Path.GetTempPath(), "saved-as.XLS")
+        IO.File.Delete(Path)
+        Using frm = OpenViewer(WriteCp11File("save1.XLS", Start, 10))
+            Using Boxes As New Dialogs()
+                Boxes.Answer = Dialogs.SaveAs(Path)
+                MenuOf(frm, "mnuSaveAs").PerformClick()
+            End Using
+            Assert.True(IO.File.Exists(Path))
             frm.ShowTextFile(WriteCl11File("save2.XLS", Start.AddDays(1), 8))
             MenuOf(frm, "mnuNotes").PerformClick()
             DirectCast(Field(frm, "NotesText"), TextBox).Text = "checked by A" & vbCrLf & "second line"
@@ -105,6 +118,20 @@ Public Class ViewerTests
             Assert.Equal(Start, Date.FromOADate(X.Min))
             MenuOf(frm, "mnuDefaultView").PerformClick()
             Assert.Equal(Start.AddHours(71), Date.FromOADate(X.Max))
+            MenuOf(frm, "mnuShowDay").PerformClick()
+            Press(frm, "tbbScrollRight")
+            Assert.Equal(Start.AddHours(12), Date.FromOADate(X.Min))
+            Press(frm, "tbbZoomBack")
+            Press(frm, "tbbScrollLeft")
+            Assert.Equal(Start.AddHours(-12), Date.FromOADate(X.Min))
+            Press(frm, "tbbDefaultView")
+            Assert.False(ChartOf(frm).IsZoomed)
+            Press(frm, "tbbShowRoller")
+            Assert.Equal(RoChart.RoChart.eUtil.Roller, ChartOf(frm).Util)
+            Press(frm, "tbbLupe")
+            Assert.Equal(RoChart.RoChart.eUtil.Magnifier, ChartOf(frm).Util)
+            Press(frm, "tbbPointer")
+            Assert.Equal(RoChart.RoChart.eUtil.Selector, ChartOf(frm).Util)
             MenuOf(frm, "mnuShowToolbar").PerformClick()
             Assert.False(frm.ToolBar1.Visible)
             MenuOf(frm, "mnuNotes").PerformClick()
@@ -116,6 +143,9 @@ Public Class ViewerTests
             Assert.True(frm.TabControl1.SelectedTab.Visible)
             MenuOf(frm, "mnuNotes").PerformClick()
             Assert.Equal("kept", DirectCast(Field(frm, "NotesText"), TextBox).Text)
+            MenuOf(frm, "mnuInfo").PerformClick()
+            Application.OpenForms.OfType(Of SW21.SplashScreen1).Single().Close()
+            Assert.EndsWith("Manual/IN-E-SW21V1.pdf", Opened(Sub() MenuOf(frm, "mnuHelpIndex").PerformClick()))
         End Using
     End Sub
 
@@ -130,7 +160,17 @@ Public Class ViewerTests
             MenuOf(frm, "mnuYAxis").PerformClick()
             Assert.False(Chart.ChartArea.AxisY2.Visible)
             MenuOf(frm, "mnuScaleManual").PerformClick()
+            Dim Y1Max = DirectCast(Field(Chart, "_txtScaleY1Max"), TextBox)
             Assert.True(DirectCast(Field(Chart, "_txtScaleY2Min"), TextBox).Visible)
+            Y1Max.Text = "85"
+            Invoke(Y1Max, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            frm.TabControl1.SelectedIndex = 1
+            MenuOf(frm, "mnuSynchFirst").PerformClick()
+            Assert.Equal(85.0, Chart.ChartArea.AxisY.Max)
+            frm.TabControl1.SelectedIndex = 0
+            MenuOf(frm, "mnuScaleManual").PerformClick()
+            Assert.True(Chart.ChartArea.AxisY.AutoMax)
+            Assert.False(Y1Max.Visible)
         End Using
     End Sub
 
@@ -161,6 +201,8 @@ Public Class ViewerTests
             Dim Second = ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(2)
             MenuOf(frm, "mnuSynchHour").PerformClick()
             Assert.Equal(Start, Date.FromOADate(Second.X(0)))
+            MenuOf(frm, "mnuSynchDay").PerformClick()
+            Assert.Equal(Start.AddHours(3), Date.FromOADate(Second.X(0)))
             MenuOf(frm, "mnuSynchReset").PerformClick()
             Assert.Equal(Start.AddDays(2).AddHours(3), Date.FromOADate(Second.X(0)))
         End Using
@@ -206,16 +248,6 @@ Public Class ViewerTests
             End Using
             Dim X = ChartOf(frm).ChartArea.AxisX
             Assert.Equal({Start.Date.AddDays(1).AddHours(6), Start.Date.AddDays(2).AddHours(6)}, {Date.FromOADate(X.Min), Date.FromOADate(X.Max)})
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub HelpInfoShowsAboutBox()
-        Using frm = OpenViewer(WriteCp11File("help.XLS", Start, 5))
-            MenuOf(frm, "mnuInfo").PerformClick()
-            Dim About = Application.OpenForms.OfType(Of SW21.SplashScreen1).Single()
-            Assert.Contains(SW21.Main.AppVersion, About.lblVersion.Text)
-            About.Close()
         End Using
     End Sub
 

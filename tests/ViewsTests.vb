@@ -12,6 +12,38 @@ Public Class ViewsTests
         Return View
     End Function
 
+    ''' <summary>
+    ''' Clicks a tab's Download and saves as Name in the temp folder; with Abort given, clicks it at
+    ''' once. Waits until the progress panel closes and the download has ended. The file's path.
+    ''' </summary>
+    Private Shared Function Download(View As Control, Handler As String, Name As String, Panel As Control, Optional Abort As Button = Nothing) As String
+        Dim Path = IO.Path.Combine(IO.Path.GetTempPath(), Name)
+        IO.File.Delete(Path)
+        Using Boxes As New Dialogs()
+            Boxes.Answer = Dialogs.SaveAs(Path)
+            Invoke(View, Handler, View, Nothing)
+        End Using
+        If Abort IsNot Nothing Then Abort.PerformClick()
+        Dim Deadline = Now.AddSeconds(30)
+        Dim Thread = DirectCast(Field(View, "_DownloadThread"), Threading.Thread)
+        Do While (Panel.Visible Or Thread.IsAlive) And Now < Deadline
+            Application.DoEvents()
+        Loop
+        Return Path
+    End Function
+
+    ''' <summary>The data lines of a downloaded file, after checking that the viewer opened on it.</summary>
+    Private Shared Function DownloadedRows(Path As String) As String()
+        Dim Lines = IO.File.ReadAllLines(Path, Text.Encoding.Default)
+        Assert.EndsWith("[#I]Device description", Lines(0))
+        Dim Rows = Lines.Skip(Array.IndexOf(Lines, "[#D]") + 1).ToArray()
+        Using frm = Application.OpenForms.OfType(Of SW21.frmViewData).Last()
+            Assert.Equal(Path, frm.TabControl1.TabPages(1).Text)
+            Assert.Equal(Rows.Length, DirectCast(Field(frm, "lwDataTables"), ListView())(0).Items.Count)
+        End Using
+        Return Rows
+    End Function
+
     <Fact>
     Public Sub Cp11AutoSearchReadsDeviceAndAdjustRules()
         Dim View = Shown(Of SW21.CP11View)()
@@ -51,11 +83,42 @@ Public Class ViewsTests
     End Sub
 
     <Fact>
-    Public Sub Cl11StartNoKeepsYesClears()
+    Public Sub Cp11DescriptionDownloadAndAbort()
+        Dim View = Shown(Of SW21.CP11View)()
+        View.cbPortsCP11.SelectedIndex = View.cbPortsCP11.FindStringExact("COM13")
+        Invoke(View, "LinkLabel1_LinkClicked", View, Nothing)
+        View.txtDescription.Text = "Room 7"
+        Invoke(View, "llSetDescription_LinkClicked", View, Nothing)
+        Assert.Equal("Room 7", New SW21.IxlaVia.CP11 With {.Comport = 13}.ReadIdentifier())
+        Dim Rows = DownloadedRows(Download(View, "llDownload_LinkClicked", "cp11dl.XLS", View.Panel1))
+        Assert.Equal(45, Rows.Length)
+        Assert.StartsWith(DevicesFixture.First.ToString("MM/dd/yyyy") & vbTab & "08:00:00" & vbTab, Rows(0))
+        Assert.Contains("--.-", Rows(3))
+        Assert.False(IO.File.Exists(Download(View, "llDownload_LinkClicked", "cp11abort.XLS", View.Panel1, View.btnAbort)))
+        View.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub Cl11SettingsDownloadStartAndStop()
         Dim View = Shown(Of SW21.CL11View)()
         View.cbPortsCL11.SelectedIndex = View.cbPortsCL11.FindStringExact("COM14")
         Invoke(View, "llSearchCL11_LinkClicked", View, Nothing)
         Dim Dev As New SW21.IxlaVia.CL11 With {.Comport = 14}
+        View.txtDescriptionCl11.Text = "Store 2"
+        Invoke(View, "llChangeSerialCl11_LinkClicked", View, Nothing)
+        Assert.Equal("Store 2", Dev.ReadIdentifier())
+        Dev.WriteClock(#1/1/2020#)
+        Using Boxes As New Dialogs(DialogResult.Yes)
+            Invoke(View, "llUptateTimeCl11_LinkClicked", View, Nothing)
+        End Using
+        Assert.InRange(Dev.ReadClock(), Now.AddSeconds(-5), Now.AddSeconds(5))
+        View.dtpIntervalCl11.Value = #1/1/2000 12:30:00 AM#
+        Invoke(View, "llChangeIntervallCl11_LinkClicked", View, Nothing)
+        Assert.Equal(1800, CInt(Dev.ReadLoggSettings().Interval.TotalSeconds))
+        Dim Rows = DownloadedRows(Download(View, "llDownloadCl11_LinkClicked", "cl11dl.XLS", View.Panel1))
+        Assert.Equal(Dev.ReadLoggSettings().RecordCount, Rows.Length)
+        Assert.Equal(6, Rows(0).Split(CChar(vbTab)).Length)
+        Assert.False(IO.File.Exists(Download(View, "llDownloadCl11_LinkClicked", "cl11abort.XLS", View.Panel1, View.btnAbort)))
         Dim Before = Dev.ReadLoggSettings().RecordCount
         Using Boxes As New Dialogs(DialogResult.No)
             Invoke(View, "llStartCL11_LinkClicked", View, Nothing)
@@ -66,6 +129,10 @@ Public Class ViewsTests
             Invoke(View, "llStartCL11_LinkClicked", View, Nothing)
         End Using
         Assert.Equal(0, Dev.ReadLoggSettings().RecordCount)
+        Using Boxes As New Dialogs()
+            Invoke(View, "llStopCL11_LinkClicked", View, Nothing)
+            Assert.Empty(Boxes.Texts)
+        End Using
         View.FindForm().Close()
     End Sub
 
@@ -85,7 +152,7 @@ Public Class ViewsTests
     End Sub
 
     <Fact>
-    Public Sub Hf1ReadAndWriteSettings()
+    Public Sub Hf1ReadWriteSettingsAndAdjust()
         Dim View = Shown(Of SW21.HF1View)()
         View.cbPortsHf1.SelectedIndex = 0
         Invoke(View, "LinkLabel2_LinkClicked", View, Nothing)
@@ -97,7 +164,22 @@ Public Class ViewsTests
         Dim Read = New SW21.IxlaVia.HF1 With {.Comport = 15}.ReadOutputSettings()
         Assert.Equal(70.0F, Read.TempHigh)
         Assert.Equal(SW21.IxlaVia.HF1.OutputSettings.Unit.Farenheit, Read.TempUnit)
+        View.cbRefValue.SelectedIndex = 1
+        Invoke(View, "llAdjust_LinkClicked", View, Nothing)
+        Threading.Thread.Sleep(1600)
+        Assert.InRange(New SW21.IxlaVia.HF1 With {.Comport = 15}.ReadMeasureData().Humi, 79.5F, 80.5F)
         View.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub CommunicationHandleRules()
+        Assert.Equal(-2, SW21.IxlaVia.Communication.Read(9999, New Byte(0) {}, 10))
+        SW21.IxlaVia.Communication.Close(9999)
+        Dim Handle = SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "13", 0)
+        Assert.True(Handle > 0)
+        Assert.Equal(-2, SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "13", 0))
+        SW21.IxlaVia.Communication.Close(Handle)
+        Assert.True(SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "99", 0) < 0)
     End Sub
 
 End Class
