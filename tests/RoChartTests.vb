@@ -91,6 +91,11 @@ Public Class RoChartTests
             Items(8).PerformClick()
             Dim Editor = DirectCast(Field(Chart, "_txtLabelEditor"), TextBox)
             Assert.True(Editor.Visible)
+            Mouse(Chart, "OnMouseDown", MouseButtons.Left, 100, 100)
+            Assert.False(Editor.Visible)
+            Dim At = Chart.ChartLabels(0).Location
+            Mouse(Chart, "OnMouseDown", MouseButtons.Left, At.X + 2, At.Y + 2)
+            Popup(Chart)(10).PerformClick()
             Assert.Equal("{Enter your text}", Editor.Text)
             Editor.Text = "Door open"
             Invoke(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))

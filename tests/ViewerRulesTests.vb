@@ -31,6 +31,12 @@ Public Class ViewerRulesTests
             Assert.Equal(261.0, Chart.ChartGroups.Group1.ChartData.SeriesList(0).Y(5))
             Invoke(frm, "GenerateStatistik")
             Assert.Contains("MKT: 18.330", DirectCast(Field(frm, "StatisticText"), TextBox).Text)
+            Dim Stat = MenuOf(frm, "mnuStatistik")
+            Invoke(Stat, "OnPopup", EventArgs.Empty)
+            Stat.MenuItems(1).PerformClick()
+            Dim Lines = DirectCast(Field(frm, "StatisticText"), TextBox).Lines
+            Assert.Equal(4, Lines.Count(Function(l) l.StartsWith("Mean: ")))
+            Assert.Contains("MKT: 18.330", Lines)
         End Using
     End Sub
 

@@ -179,11 +179,18 @@ Public Class ViewerTests
         Using frm = OpenViewer(WriteCp11File("late.XLS", Start.AddHours(5), 4))
             frm.ShowTextFile(WriteCp11File("early.XLS", Start, 3))
             frm.ShowTextFile(WriteCp11File("last.XLS", Start.AddDays(1), 2))
-            MenuOf(frm, "mnuCombine").PerformClick()
+            frm.TabControl1.SelectedIndex = 1
+            Application.DoEvents()
+            frm.TabControl1.SelectedIndex = 0
+            Using Boxes As New Dialogs()
+                MenuOf(frm, "mnuCombine").PerformClick()
+                Assert.Empty(Boxes.Texts)
+            End Using
             Dim Rows = Table(frm, 0).Items.Cast(Of ListViewItem)
             Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8", "9"}, Rows.Select(Function(r) r.Text).ToArray())
             Assert.Equal({"08:00:00", "09:00:00", "10:00:00", "13:00:00", "14:00:00", "15:00:00", "16:00:00", "08:00:00", "09:00:00"}, Rows.Select(Function(r) r.SubItems(2).Text).ToArray())
             Assert.Equal({"Chart", "Combined -All-"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Assert.Equal(9, ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(0).X.Length)
         End Using
         Using frm = OpenViewer(WriteCp11File("r1.XLS", Start, 48))
             frm.ShowTextFile(WriteCp11File("r2.XLS", Start.AddDays(3), 5))
@@ -199,6 +206,8 @@ Public Class ViewerTests
         Using frm = OpenViewer(WriteCp11File("s1.XLS", Start, 5))
             frm.ShowTextFile(WriteCp11File("s2.XLS", Start.AddDays(2).AddHours(3), 5))
             Dim Second = ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(2)
+            Assert.Null(Invoke(ChartOf(frm), "ValueAt", 0, CDbl(Second.X(1))))
+            Assert.Equal(41.0, CDbl(Invoke(ChartOf(frm), "ValueAt", 4, CDbl(Second.X(1)))), 3)
             MenuOf(frm, "mnuSynchHour").PerformClick()
             Assert.Equal(Start, Date.FromOADate(Second.X(0)))
             MenuOf(frm, "mnuSynchDay").PerformClick()

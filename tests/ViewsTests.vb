@@ -47,6 +47,11 @@ Public Class ViewsTests
     <Fact>
     Public Sub Cp11AutoSearchReadsDeviceAndAdjustRules()
         Dim View = Shown(Of SW21.CP11View)()
+        Using Boxes As New Dialogs()
+            View.cbPortsCP11.SelectedIndex = View.cbPortsCP11.FindStringExact("COM15")
+            Invoke(View, "LinkLabel1_LinkClicked", View, Nothing)
+            Assert.Equal({"Communication error"}, Boxes.Texts)
+        End Using
         View.cbPortsCP11.SelectedIndex = 0
         Invoke(View, "LinkLabel1_LinkClicked", View, Nothing)
         Assert.Equal({"COM13", "V1.10", "45"}, {View.cbPortsCP11.Text, View.lblVersion.Text, View.lblLoggCount.Text})

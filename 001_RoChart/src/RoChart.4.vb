@@ -244,20 +244,19 @@ Partial Public Class RoChart
                 Diff = First - Start
                 X = CType(sOriginalData(n).XData.Clone(), Double())
                 For i As Integer = 0 To X.Length - 1
-                    Select Case Mode
-                        Case eSynchMode.First
-                            X(i) += Diff
-                        Case eSynchMode.Hour
-                            X(i) += Math.Round(Diff * 24) / 24
-                        Case eSynchMode.Day
-                            X(i) += Math.Round(Diff)
-                        Case eSynchMode.Week
-                            X(i) += Math.Round(Diff / 7) * 7
-                        Case eSynchMode.Month
-                            X(i) = DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
-                        Case eSynchMode.Year
-                            X(i) = DateAdd(DateInterval.Year, DateDiff(DateInterval.Year, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
-                    End Select
+                    If Mode = eSynchMode.First Then
+                        X(i) += Diff
+                    ElseIf Mode = eSynchMode.Hour Then
+                        X(i) += Math.Round(Diff * 24) / 24
+                    ElseIf Mode = eSynchMode.Day Then
+                        X(i) += Math.Round(Diff)
+                    ElseIf Mode = eSynchMode.Week Then
+                        X(i) += Math.Round(Diff / 7) * 7
+                    ElseIf Mode = eSynchMode.Month Then
+                        X(i) = DateAdd(DateInterval.Month, DateDiff(DateInterval.Month, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
+                    ElseIf Mode = eSynchMode.Year Then
+                        X(i) = DateAdd(DateInterval.Year, DateDiff(DateInterval.Year, Date.FromOADate(Start), Date.FromOADate(First)), Date.FromOADate(X(i))).ToOADate
+                    End If
                 Next
                 Series(n).X.CopyDataIn(X)
                 GraphSettings1(n).XOffset = X(0) - sOriginalData(n).XData(0)
@@ -377,25 +376,24 @@ Partial Public Class RoChart
                 If Line.IndexOf("=") < 0 Then Continue For
                 Key = Line.Substring(0, Line.IndexOf("="))
                 Value = Line.Substring(Line.IndexOf("=") + 1)
-                Select Case Key
-                    Case "Index"
-                        Lbl = ChartLabels.LabelsCollection.AddNewLabel()
-                        Lbl.AttachMethod = AttachMethodEnum.DataCoordinate
-                        Index = CInt(Value)
-                        Lbl.AttachMethodData.GroupIndex = 0
-                        If Index = -2 Or Index = 1 Then Lbl.AttachMethodData.GroupIndex = 1
-                        Lbl.AttachMethodData.SeriesIndex = 0
-                        If Index < 0 Then Lbl.AttachMethodData.SeriesIndex = -1
-                        NumberOfUserLabels = ChartLabels.LabelsCollection.Count
-                    Case "Orientation"
-                        Lbl.Compass = CType(CInt(Value), LabelCompassEnum)
-                    Case "Text"
-                        Lbl.Text = Value
-                    Case "XPos"
-                        Lbl.AttachMethodData.X = CDate(Value).ToOADate
-                    Case "YPos"
-                        Lbl.AttachMethodData.Y = CDbl(Value)
-                End Select
+                If Key = "Index" Then
+                    Lbl = ChartLabels.LabelsCollection.AddNewLabel()
+                    Lbl.AttachMethod = AttachMethodEnum.DataCoordinate
+                    Index = CInt(Value)
+                    Lbl.AttachMethodData.GroupIndex = 0
+                    If Index = -2 Or Index = 1 Then Lbl.AttachMethodData.GroupIndex = 1
+                    Lbl.AttachMethodData.SeriesIndex = 0
+                    If Index < 0 Then Lbl.AttachMethodData.SeriesIndex = -1
+                    NumberOfUserLabels = ChartLabels.LabelsCollection.Count
+                ElseIf Key = "Orientation" Then
+                    Lbl.Compass = CType(CInt(Value), LabelCompassEnum)
+                ElseIf Key = "Text" Then
+                    Lbl.Text = Value
+                ElseIf Key = "XPos" Then
+                    Lbl.AttachMethodData.X = CDate(Value).ToOADate
+                ElseIf Key = "YPos" Then
+                    Lbl.AttachMethodData.Y = CDbl(Value)
+                End If
             Next
             Me.Invalidate()
         Catch ex As Exception

@@ -25,6 +25,9 @@ Partial Public Class RoChart
         Dim Hole As Double = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
         Dim Found As Object = Nothing
         Dim Y As Double
+        If s.X.Length > 0 Then
+            If X > s.X(s.X.Length - 1) Then Return Nothing
+        End If
         For i As Integer = 0 To s.X.Length - 1
             If s.X(i) > X Then Exit For
             Y = s.Y(i)
@@ -97,6 +100,8 @@ Partial Public Class RoChart
     End Function
 
     Private Sub SelectAt(ByVal px As Integer, ByVal py As Integer)
+        ' A click elsewhere closes the editor as Escape does, so no text goes to another label.
+        txtLabelEditor.Visible = False
         SelectedLabel = LabelAt(px, py)
         SelectedGraph = -1
         If SelectedLabel < 0 Then SelectedGraph = GraphAt(px, py)
@@ -202,15 +207,16 @@ Partial Public Class RoChart
     Private Sub RoChart_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
         Dim gr As Graphics = e.Graphics
         Dim r As Rectangle
+        Dim p As Pen
         Try
             r = PlotAreaBounds()
             If SelectedGraph >= 0 And SelectedGraph < GraphCount() Then
                 If IsShown(SelectedGraph) Then DrawSelectedGraph(gr, r)
             End If
             If ZoomStatus = eDrawRectangle.ACTIVE Then
-                Using p As Pen = NewPen(Settings.RectangleStyle)
-                    gr.DrawRectangle(p, Math.Min(XPos1, XPos2), Math.Min(YPos1, YPos2), Math.Abs(XPos2 - XPos1), Math.Abs(YPos2 - YPos1))
-                End Using
+                p = NewPen(Settings.RectangleStyle)
+                gr.DrawRectangle(p, Math.Min(XPos1, XPos2), Math.Min(YPos1, YPos2), Math.Abs(XPos2 - XPos1), Math.Abs(YPos2 - YPos1))
+                p.Dispose()
             End If
             If CurrentUtil = eUtil.Roller And RollerXPos >= r.Left And RollerXPos <= r.Right Then DrawRoller(gr, r)
         Catch ex As Exception
@@ -225,20 +231,20 @@ Partial Public Class RoChart
         Dim Points As New List(Of Point)
         Dim px, py As Integer
         Dim OldClip As Region = gr.Clip
+        Dim p As Pen = NewPen(Settings.SelectedStyle)
         gr.SetClip(r)
-        Using p As Pen = NewPen(Settings.SelectedStyle)
-            For i As Integer = 0 To s.X.Length
-                If i = s.X.Length Then
-                    If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
-                ElseIf s.Y(i) = Group.ChartData.Hole Then
-                    If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
-                    Points.Clear()
-                Else
-                    Group.DataCoordToCoord(s.X(i), s.Y(i), px, py)
-                    Points.Add(New Point(px, py))
-                End If
-            Next
-        End Using
+        For i As Integer = 0 To s.X.Length
+            If i = s.X.Length Then
+                If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
+            ElseIf s.Y(i) = Group.ChartData.Hole Then
+                If Points.Count > 1 Then gr.DrawLines(p, Points.ToArray())
+                Points.Clear()
+            Else
+                Group.DataCoordToCoord(s.X(i), s.Y(i), px, py)
+                Points.Add(New Point(px, py))
+            End If
+        Next
+        p.Dispose()
         gr.Clip = OldClip
     End Sub
 
@@ -249,9 +255,9 @@ Partial Public Class RoChart
         Dim Value As Object
         Dim Size As SizeF
         Dim Left As Single
-        Using p As Pen = NewPen(Settings.RollerStyle)
-            gr.DrawLine(p, RollerXPos, r.Top, RollerXPos, r.Bottom)
-        End Using
+        Dim p As Pen = NewPen(Settings.RollerStyle)
+        gr.DrawLine(p, RollerXPos, r.Top, RollerXPos, r.Bottom)
+        p.Dispose()
         ChartGroups.Group0.CoordToDataCoord(RollerXPos, r.Top, x, y)
         Text = Format(Date.FromOADate(x), "g")
         For n As Integer = 0 To GraphCount() - 1

@@ -328,6 +328,7 @@ Partial Public Class frmViewData
         Try
             Dim i, n, idx As Integer, TS, LastTS As DateTime
             Dim features() As String
+            Dim Items() As ListViewItem
 
             ' This runs only with several files loaded. With one file, Combine and Reduce both
             ' leave the data unchanged.
@@ -362,7 +363,10 @@ Partial Public Class frmViewData
                     ' in order and numbered as they go.
                     If LastTS > TS Then
                         ' Wenn neuer TS grösser als letzter gesamt TS -> alles kopieren
-                        For Each item As ListViewItem In lwDataTables(i).Items.Cast(Of ListViewItem).ToArray()
+                        ' Mono enumerates the live collection, so rows are moved from a copy of it.
+                        ReDim Items(lwDataTables(i).Items.Count - 1)
+                        lwDataTables(i).Items.CopyTo(Items, 0)
+                        For Each item As ListViewItem In Items
                             lwDataTables(i).Items.Remove(item)
                             item.Text = idxRow
                             idxRow += 1
@@ -378,7 +382,9 @@ Partial Public Class frmViewData
                         Next
                         ' idx is raised before each insert, so the file's rows stay in their own
                         ' order directly after the row that was found.
-                        For Each item As ListViewItem In lwDataTables(i).Items.Cast(Of ListViewItem).ToArray()
+                        ReDim Items(lwDataTables(i).Items.Count - 1)
+                        lwDataTables(i).Items.CopyTo(Items, 0)
+                        For Each item As ListViewItem In Items
                             idx += 1
                             lwDataTables(i).Items.Remove(item)
                             lwDataTables(0).Items.Insert(idx, item)
@@ -389,7 +395,9 @@ Partial Public Class frmViewData
                 ' Indexe neu vergeben
                 lwDataTables(0).BeginUpdate()
                 idxRow = 1
-                For Each item As ListViewItem In lwDataTables(0).Items.Cast(Of ListViewItem).ToArray()
+                ReDim Items(lwDataTables(0).Items.Count - 1)
+                lwDataTables(0).Items.CopyTo(Items, 0)
+                For Each item As ListViewItem In Items
                     TS = CDate(item.SubItems(1).Text & " " & item.SubItems(2).Text)
                     ' Combine passes MinValue to MaxValue, so it drops nothing. Reduce keeps only
                     ' rows inside the chart range and renumbers them 1, 2, 3 without gaps.
@@ -403,8 +411,10 @@ Partial Public Class frmViewData
                 lwDataTables(0).EndUpdate()
 
                 ' Enable Virtual Mode
-                lwVirtualTables(0).VirtualListSize = lwDataTables(0).Items.Count
+                ' The handler comes first: Mono asks a list that was shown for its items as soon as
+                ' VirtualListSize is set.
                 AddHandler lwVirtualTables(0).RetrieveVirtualItem, AddressOf listView1_RetrieveVirtualItem
+                lwVirtualTables(0).VirtualListSize = lwDataTables(0).Items.Count
 
                 ' Only table 0 remains. The arrays shrink to one element to match.
                 For i = 1 To TabPages.Length - 1

@@ -224,6 +224,22 @@ Partial Public Class frmViewData
                 End If
             End If
 
+            If Table.Columns.Count >= 7 Then
+                ReDim Preserve StatistikArr(34)
+                StatistikArr(28) = ""
+                StatistikArr(29) = Table.Columns(6).Text
+                StatistikArr(30) = MinText & ": " & statistic.MinValue(3) & "  (" & statistic.MinTime(3) & ")"
+                StatistikArr(31) = MaxText & ": " & statistic.MaxValue(3) & "  (" & statistic.MaxTime(3) & ")"
+                StatistikArr(32) = MittelwertText & ": " & Format(statistic.Mittelwert(3), "0.000")
+                StatistikArr(33) = StdText & ": " & Format(statistic.StdAbweichung(3), "0.000")
+                ' MKT ausgeben
+                If Table.Columns(6).Text.IndexOf("°") > 0 Then
+                    StatistikArr(34) = AlarmEndText & ": " & Format(statistic.MKT(3), "0.000")
+                Else
+                    StatistikArr(34) = ""
+                End If
+            End If
+
             ' The alarm blocks are appended after the channel lines. The array is passed ByRef
             ' because AddAlarmStatistic reallocates it.
             AddAlarmStatistic(Table, StatistikArr, header_info.Interval)

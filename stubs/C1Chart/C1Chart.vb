@@ -512,7 +512,7 @@ Public Class Axis
     Private ReadOnly _GridMajor, _GridMinor As ChartGridStyle
     Private RangeVersion As Integer = -1
     Private Range() As Double
-    Public AutoMajor As Boolean = True
+    Public Property AutoMajor As Boolean = True
 
     Friend Sub New(chart As C1Chart, kind As Integer)
         Me.Chart = chart
@@ -770,8 +770,8 @@ Public Class ChartGroup
     Private ReadOnly Chart As C1Chart
     Private ReadOnly Index As Integer
     Private ReadOnly _ChartData As ChartData
-    Public ChartType As Chart2DTypeEnum
-    Public Stacked As Boolean
+    Public Property ChartType As Chart2DTypeEnum
+    Public Property Stacked As Boolean
 
     Friend Sub New(chart As C1Chart, index As Integer)
         Me.Chart = chart
@@ -1017,7 +1017,7 @@ End Class
 
 ''' <summary>The stand-in draws no symbols; the shape is kept.</summary>
 Public Class ChartSymbolStyle
-    Public Shape As SymbolShapeEnum
+    Public Property Shape As SymbolShapeEnum
 End Class
 
 Public Class ChartLabels
@@ -1071,10 +1071,10 @@ Public Class LabelsCollection
 End Class
 
 Public Class AttachMethodData
-    Public GroupIndex As Integer
-    Public SeriesIndex As Integer = -1
-    Public X As Double
-    Public Y As Double
+    Public Property GroupIndex As Integer
+    Public Property SeriesIndex As Integer = -1
+    Public Property X As Double
+    Public Property Y As Double
 End Class
 
 ''' <summary>A text placed beside its point (client or data coordinates of a group, by AttachMethod),
@@ -1084,9 +1084,9 @@ Public Class Label
     Private _Text As String = ""
     Private _Compass As LabelCompassEnum
     Private _Size As Size
-    Public AttachMethod As AttachMethodEnum
-    Public ReadOnly AttachMethodData As New AttachMethodData
-    Public Offset As Integer = 10
+    Private Const Offset As Integer = 10
+    Public Property AttachMethod As AttachMethodEnum
+    Public Property AttachMethodData As New AttachMethodData
 
     Friend Sub New(chart As C1Chart)
         Me.Chart = chart

@@ -97,10 +97,16 @@ Public Class RS232
     ''' </summary>
     Public Shared Function GetPortAdressses() As String()
         Dim result As String()
+        Dim Ports As New List(Of String)
+        Dim Name As String
         Try
             If Environment.OSVersion.Platform = PlatformID.Unix Then
                 ' Mono opens "COM3" relative to the working folder: the ports are the COMn links there.
-                result = IO.Directory.GetFileSystemEntries(Application.StartupPath, "COM*").Select(Function(f) IO.Path.GetFileName(f)).Where(Function(n) IsNumeric(n.Substring(3))).ToArray()
+                For Each Entry As String In IO.Directory.GetFileSystemEntries(Application.StartupPath, "COM*")
+                    Name = IO.Path.GetFileName(Entry)
+                    If IsNumeric(Name.Substring(3)) Then Ports.Add(Name)
+                Next
+                result = Ports.ToArray()
             Else
                 result = SerialPort.GetPortNames()
             End If
