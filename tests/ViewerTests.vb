@@ -191,6 +191,15 @@ Public Class ViewerTests
             Assert.Equal({"08:00:00", "09:00:00", "10:00:00", "13:00:00", "14:00:00", "15:00:00", "16:00:00", "08:00:00", "09:00:00"}, Rows.Select(Function(r) r.SubItems(2).Text).ToArray())
             Assert.Equal({"Chart", "Combined -All-"}, frm.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
             Assert.Equal(9, ChartOf(frm).ChartGroups.Group0.ChartData.SeriesList(0).X.Length)
+            frm.TabControl1.SelectedIndex = 1
+            Application.DoEvents()
+            Dim List = DirectCast(Field(frm, "lwVirtualTables"), ListView())(0)
+            Using Header As New Bitmap(List.Width, 12)
+                Using g = Graphics.FromImage(Header)
+                    g.CopyFromScreen(List.PointToScreen(Point.Empty), Point.Empty, Header.Size)
+                End Using
+                Assert.Contains(True, Enumerable.Range(0, Header.Width).Select(Function(x) Header.GetPixel(x, 6).GetBrightness() < 0.5))
+            End Using
         End Using
         Using frm = OpenViewer(WriteCp11File("r1.XLS", Start, 48))
             frm.ShowTextFile(WriteCp11File("r2.XLS", Start.AddDays(3), 5))

@@ -412,8 +412,10 @@ Partial Public Class frmViewData
 
                 ' Enable Virtual Mode
                 ' The handler comes first: Mono asks a list that was shown for its items as soon as
-                ' VirtualListSize is set.
+                ' VirtualListSize is set. Mono also leaves the column header of a list that was shown
+                ' blank when the size changes on a hidden tab, so the table's tab is selected for it.
                 AddHandler lwVirtualTables(0).RetrieveVirtualItem, AddressOf listView1_RetrieveVirtualItem
+                TabControl1.SelectedTab = TabPages(0)
                 lwVirtualTables(0).VirtualListSize = lwDataTables(0).Items.Count
 
                 ' Only table 0 remains. The arrays shrink to one element to match.
