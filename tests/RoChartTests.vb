@@ -93,6 +93,7 @@ Public Class RoChartTests
             Assert.True(Editor.Visible)
             Mouse(Chart, "OnMouseDown", MouseButtons.Left, 100, 100)
             Assert.False(Editor.Visible)
+            Invoke(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Dim At = Chart.ChartLabels(0).Location
             Mouse(Chart, "OnMouseDown", MouseButtons.Left, At.X + 2, At.Y + 2)
             Popup(Chart)(10).PerformClick()

@@ -439,6 +439,9 @@ Partial Public Class RoChart
 
     ''' <summary>Enter keeps the text typed, Escape drops it.</summary>
     Private Sub txtLabelEditor_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtLabelEditor.KeyDown
+        ' Mono leaves the keyboard focus on the editor once it is hidden (Windows moves it on), so
+        ' keys typed after it was closed are not for a label.
+        If txtLabelEditor.Visible = False Then Exit Sub
         If e.KeyCode = Keys.Enter Then
             ChartLabels(SelectedLabel).Text = txtLabelEditor.Text
             txtLabelEditor.Visible = False
