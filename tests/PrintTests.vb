@@ -48,6 +48,17 @@ Public Class PrintTests
             Assert.Equal(All, Pages(frm, "pd_PrintPage"))
             Assert.Equal(1, Scales.Distinct().Count())
             Assert.Equal(2, Pages(frm, "pd_PrintSelectedPages", 2, 3))
+            ' The last page printed alone shows what the whole printout shows there: the last rows,
+            ' then blank padding lines. Only the footer line (time, page) may differ.
+            Using Whole As New Bitmap(827, 1169), Alone As New Bitmap(827, 1169)
+                Pages(frm, "pd_PrintPage", LastPage:=Whole)
+                Pages(frm, "pd_PrintSelectedPages", All, All, Scales, Alone)
+                For y = 0 To CInt(Scales.Last() * (Margins.Bottom - 1.5 * PrintFont.GetHeight())) Step 2
+                    For x = 0 To 826 Step 2
+                        Assert.Equal(Whole.GetPixel(x, y).ToArgb, Alone.GetPixel(x, y).ToArgb)
+                    Next
+                Next
+            End Using
             Dim Visible = DirectCast(Field(frm, "lwVirtualTables"), ListView())(0)
             For i = 0 To 79
                 Visible.SelectedIndices.Add(i)
@@ -70,6 +81,12 @@ Public Class PrintTests
             Using Page As New Bitmap(827, 1169)
                 Assert.Equal(1, Pages(frm, "pd_PrintChart", LastPage:=Page))
                 ' The chart image reaches down to the four lines above the bottom margin.
+                Assert.NotEqual(Color.White.ToArgb, Page.GetPixel(60, CInt(Margins.Bottom - 5 * PrintFont.GetHeight())).ToArgb)
+                SetField(frm, "ChartFooterLines", Nothing)
+                Using Boxes As New Dialogs()
+                    Assert.Equal(1, Pages(frm, "pd_PrintChart", LastPage:=Page))
+                    Assert.Empty(Boxes.Texts)
+                End Using
                 Assert.NotEqual(Color.White.ToArgb, Page.GetPixel(60, CInt(Margins.Bottom - 5 * PrintFont.GetHeight())).ToArgb)
             End Using
         End Using

@@ -26,6 +26,11 @@ Public Class RoChartTests
             Assert.Equal({True, False}, G1.Cast(Of ChartDataSeries).Select(Function(s) s.Display = SeriesDisplayEnum.Show).ToArray())
             Assert.Equal(40.0, G0(0).Y(0), 3)
             Assert.Equal(730.0, G1(0).Y(23), 3)
+            ' A style set too short for both Y axes fails the chart's construction instead of
+            ' leaving it half built.
+            Dim Style = SW21.IniFile.StrViewData.ChartData
+            Style.GraphStyle = {Style.GraphStyle(0)}
+            Assert.Throws(Of IndexOutOfRangeException)(Function() New RoChart.RoChart(RoChart.RoChart.eWorkingMode.Standalone, Style, New RoChart.RoChart.tsChartText()))
         End Using
     End Sub
 
@@ -55,6 +60,9 @@ Public Class RoChartTests
             Assert.False(Chart.IsZoomed)
             Assert.Equal(0, Chart.PreviousViewCount + Chart.NextViewCount)
             Assert.Equal(FullMax, X.Max)
+            Chart.Util = RoChart.RoChart.eUtil.Magnifier
+            Chart.Util = RoChart.RoChart.eUtil.Selector
+            Assert.Equal(Cursors.Default, Chart.Cursor)
         End Using
     End Sub
 

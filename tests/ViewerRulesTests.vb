@@ -50,10 +50,10 @@ Public Class ViewerRulesTests
             Stat.MenuItems(1).PerformClick()
             Dim Text = DirectCast(Field(frm, "StatisticText"), TextBox).Lines
             Dim Periods = Text.Where(Function(l) l.StartsWith("Readings: ")).ToArray()
-            Assert.Equal({"Readings: 2", "Readings: 4"}, Periods)
+            Assert.Equal({"Readings: 2", "Readings: 5"}, Periods)
             Assert.Contains("From: 03/13/2026 13:00:00", Text)
-            Assert.Contains("Alarm count: 6", Text)
-            Assert.Contains("Alarm time: 06:00:00", Text)
+            Assert.Contains("Alarm count: 7", Text)
+            Assert.Contains("Alarm time: 07:00:00", Text)
         End Using
     End Sub
 

@@ -33,6 +33,16 @@ Public Class ViewerTests
             Assert.Equal(Start.AddHours(23), Date.FromOADate(Humidity.X(23)))
             Assert.Equal(Single.MaxValue, CSng(Humidity.Y(4)))
         End Using
+        ' A long device description puts the first series block at line 48 of the read buffer.
+        Dim Lines As New List(Of String)(IO.File.ReadAllLines(Path, Text.Encoding.Default))
+        Lines.InsertRange(2, Enumerable.Range(1, 39).Select(Function(i) "line " & i))
+        IO.File.WriteAllLines(Path, Lines, Text.Encoding.Default)
+        Using Boxes As New Dialogs()
+            Using frm = OpenViewer(Path)
+                Assert.Empty(Boxes.Texts)
+                Assert.Equal(24, Table(frm, 0).Items.Count)
+            End Using
+        End Using
     End Sub
 
     <Fact>
@@ -182,9 +192,24 @@ Public Class ViewerTests
             frm.TabControl1.SelectedIndex = 1
             Application.DoEvents()
             frm.TabControl1.SelectedIndex = 0
+            Dim Labels As New List(Of String) From {"[#L]"}
+            For i = 1 To 17
+                Labels.AddRange({"Index=-1", "Orientation=2", "Text=L" & i, "XPos=" & Format(Start.AddHours(i Mod 5), ""), "YPos=40.000", ""})
+            Next
+            ChartOf(frm).ReadLabels(Labels.ToArray())
             Using Boxes As New Dialogs()
                 MenuOf(frm, "mnuCombine").PerformClick()
                 Assert.Empty(Boxes.Texts)
+            End Using
+            Assert.Equal(17, ChartOf(frm).ChartLabels.LabelsCollection.Count)
+            Assert.Equal(Cursors.Default, frm.Cursor)
+            Dim Saved = IO.Path.Combine(IO.Path.GetTempPath(), "combined.XLS")
+            Invoke(frm, "SaveChartToFile", Saved)
+            Using Boxes As New Dialogs()
+                Using Reopened = OpenViewer(Saved)
+                    Assert.Empty(Boxes.Texts)
+                    Assert.Equal(17, ChartOf(Reopened).ChartLabels.LabelsCollection.Count)
+                End Using
             End Using
             Dim Rows = Table(frm, 0).Items.Cast(Of ListViewItem)
             Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8", "9"}, Rows.Select(Function(r) r.Text).ToArray())

@@ -15,20 +15,29 @@ Public Class ViewsTests
     ''' <summary>
     ''' Clicks a tab's Download and saves as Name in the temp folder; with Abort given, clicks it at
     ''' once. Waits until the progress panel closes and the download has ended. The file's path.
+    ''' With Texts given, another writer holds the file open meanwhile, and the boxes shown are kept.
     ''' </summary>
-    Private Shared Function Download(View As Control, Handler As String, Name As String, Panel As Control, Optional Abort As Button = Nothing) As String
+    Private Shared Function Download(View As Control, Handler As String, Name As String, Panel As Control, Optional Abort As Button = Nothing, Optional Texts As List(Of String) = Nothing) As String
         Dim Path = IO.Path.Combine(IO.Path.GetTempPath(), Name)
         IO.File.Delete(Path)
+        Dim Lock As IO.FileStream = Nothing
         Using Boxes As New Dialogs()
             Boxes.Answer = Dialogs.SaveAs(Path)
             Invoke(View, Handler, View, Nothing)
+            ' The download's end is handled on this thread, so the file is held before it.
+            If Texts IsNot Nothing Then Lock = New IO.FileStream(Path, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
+            If Abort IsNot Nothing Then Abort.PerformClick()
+            Dim Deadline = Now.AddSeconds(30)
+            Dim Thread = DirectCast(Field(View, "_DownloadThread"), Threading.Thread)
+            Do While (Panel.Visible Or Thread.IsAlive) And Now < Deadline
+                Application.DoEvents()
+            Loop
+            If Texts IsNot Nothing Then
+                Application.DoEvents()
+                Texts.AddRange(Boxes.Texts)
+                Lock.Dispose()
+            End If
         End Using
-        If Abort IsNot Nothing Then Abort.PerformClick()
-        Dim Deadline = Now.AddSeconds(30)
-        Dim Thread = DirectCast(Field(View, "_DownloadThread"), Threading.Thread)
-        Do While (Panel.Visible Or Thread.IsAlive) And Now < Deadline
-            Application.DoEvents()
-        Loop
         Return Path
     End Function
 
@@ -124,6 +133,13 @@ Public Class ViewsTests
         Assert.Equal(Dev.ReadLoggSettings().RecordCount, Rows.Length)
         Assert.Equal(6, Rows(0).Split(CChar(vbTab)).Length)
         Assert.False(IO.File.Exists(Download(View, "llDownloadCl11_LinkClicked", "cl11abort.XLS", View.Panel1, View.btnAbort)))
+        Dim Viewers = Application.OpenForms.OfType(Of SW21.frmViewData).Count()
+        Dim Texts As New List(Of String)
+        Dim Locked = Download(View, "llDownloadCl11_LinkClicked", "cl11locked.XLS", View.Panel1, Texts:=Texts)
+        Assert.Equal(2, Texts.Count)
+        Assert.Equal("Download error", Texts.Last())
+        Assert.Equal(0, New IO.FileInfo(Locked).Length)
+        Assert.Equal(Viewers, Application.OpenForms.OfType(Of SW21.frmViewData).Count())
         Dim Before = Dev.ReadLoggSettings().RecordCount
         Using Boxes As New Dialogs(DialogResult.No)
             Invoke(View, "llStartCL11_LinkClicked", View, Nothing)
@@ -182,6 +198,7 @@ Public Class ViewsTests
         SW21.IxlaVia.Communication.Close(9999)
         Dim Handle = SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "13", 0)
         Assert.True(Handle > 0)
+        Assert.Equal(-1, SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.USB, "1", 0))
         Assert.Equal(-2, SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "13", 0))
         SW21.IxlaVia.Communication.Close(Handle)
         Assert.True(SW21.IxlaVia.Communication.Open(SW21.IxlaVia.Communication.ePortType.COM, "99", 0) < 0)

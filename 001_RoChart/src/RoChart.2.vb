@@ -372,8 +372,10 @@ Partial Public Class RoChart
             Txt = LanguageData
 
         Catch ex As Exception
-            ' Not rethrown. Steps after the failure, including taking LanguageData, are skipped.
+            ' Nobody can have subscribed to RoChartException while the constructor runs, so the
+            ' failure is also thrown on to the caller instead of leaving a half-built chart.
             RaiseEvent RoChartException(ex.Message, ex.StackTrace)
+            Throw
         End Try
     End Sub
     ''' <summary>

@@ -64,10 +64,12 @@ Partial Public Class RoChart
                 CurrentUtil = eUtil.None
                 HideRoller()
             End If
-            ' The magnifier removes the context menu, so leaving it puts ContextMenu1 back.
-            ' Choosing Magnifier again removes it once more below.
+            ' The magnifier removes the context menu and sets its cursor, so leaving it puts
+            ' ContextMenu1 and the default cursor back. Choosing Magnifier again sets both once
+            ' more below.
             If CurrentUtil = eUtil.Magnifier Then
                 Me.ContextMenu = ContextMenu1
+                Me.Cursor = System.Windows.Forms.Cursors.Default
             End If
             If Value = eUtil.Selector Then
                 CurrentUtil = eUtil.Selector

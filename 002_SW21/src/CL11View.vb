@@ -140,6 +140,7 @@ Public Class CL11View
 
             Dim frmNoDevice As New frmDeviceNotFound
             frmNoDevice.ShowDialog()
+            frmNoDevice.Dispose()
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
         End Try
@@ -340,13 +341,19 @@ Public Class CL11View
                 Panel1.Visible = False
                 SetLinkLabelStatus(True)
                 ' The order matters. GenerateHeader overwrites the file and ends with the [#D]
-                ' marker, then GenerateDataCL11 appends the records after it.
-                GenerateHeader(_DownloadFileName)
-                GenerateDataCL11(_DownloadFileName, e.Result)
-                Dim frmViewData As New frmViewData(_DownloadFileName)
-                If Not frmViewData Is Nothing Then
-                    frmViewData.Show()
-                End If
+                ' marker, then GenerateDataCL11 appends the records after it. A header that
+                ' cannot be written ends the download with its error message, and nothing is
+                ' appended or shown.
+                Try
+                    GenerateHeader(_DownloadFileName)
+                    GenerateDataCL11(_DownloadFileName, e.Result)
+                    Dim frmViewData As New frmViewData(_DownloadFileName)
+                    If Not frmViewData Is Nothing Then
+                        frmViewData.Show()
+                    End If
+                Catch ex As Exception
+                    MsgBox(LNG("$105Download fehler"), MsgBoxStyle.Exclamation)
+                End Try
 
                 Return
             End If
@@ -354,10 +361,10 @@ Public Class CL11View
     End Sub
 
     Public Sub GenerateHeader(ByVal FileName As String)
+        Dim swr As StreamWriter = Nothing
         Try
             Dim ShortName As String
             Dim lFile As FileInfo
-            Dim swr As StreamWriter
             Dim textdata As String
 
             ' The file name is the text after the last backslash, or the whole path if there is
@@ -432,6 +439,9 @@ Public Class CL11View
 
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
+            ' The file is released, and the caller learns that the header is missing.
+            If Not swr Is Nothing Then swr.Close()
+            Throw
         End Try
 
     End Sub
@@ -458,6 +468,7 @@ Public Class CL11View
 
     Public Sub GenerateDataCL11(ByVal FileName As String, ByVal logData As List(Of IxlaVia.CL11.LoggEntry))
         Dim lineCounter As Integer = 1
+        Dim swr As StreamWriter = Nothing
 
         Try
             Dim textdata As String
@@ -465,7 +476,7 @@ Public Class CL11View
             Dim tempValue As Single, tempCo2 As Single
 
             ' AppendText adds to the end of the file, after the header.
-            Dim swr As StreamWriter = File.AppendText(FileName)
+            swr = File.AppendText(FileName)
 
             For Each LineEntry In logData
                 ' Records stamped on or after 2050-01-01 are skipped and produce no line.
@@ -528,6 +539,8 @@ Weitermachen2:
             Dim lFile As New FileInfo(FileName)
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
+            ' Closed here too, so a failed write does not keep the file locked.
+            If Not swr Is Nothing Then swr.Close()
         End Try
 
 

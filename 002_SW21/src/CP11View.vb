@@ -192,6 +192,7 @@ Public Class CP11View
             Dim f As New frmDeviceNotFound
             ' Reached only when no port answered with a version.
             f.ShowDialog()
+            f.Dispose()
 
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
@@ -310,12 +311,17 @@ Public Class CP11View
                 Panel1.Visible = False
                 SetLinkLabelStatus(True)
                 ' The header creates or truncates the file and the data is then appended, so this
-                ' order must stay.
-                GenerateHeader(_DownloadFileName)
-                GenerateData(_DownloadFileName, e.Result)
+                ' order must stay. A header that cannot be written ends the download with its
+                ' error message, and nothing is appended or shown.
+                Try
+                    GenerateHeader(_DownloadFileName)
+                    GenerateData(_DownloadFileName, e.Result)
 
-                Dim f As New frmViewData(_DownloadFileName)
-                If f IsNot Nothing Then f.Show()
+                    Dim f As New frmViewData(_DownloadFileName)
+                    If f IsNot Nothing Then f.Show()
+                Catch ex As Exception
+                    MsgBox(LNG("$105Download fehler"), MsgBoxStyle.Exclamation)
+                End Try
             End If
 
         End If
@@ -361,13 +367,14 @@ Public Class CP11View
     ''' </summary>
     ''' <param name="FileName">Datei dessem der Kopf angefügt werden soll</param>
     Public Sub GenerateHeader(ByVal FileName As String)
+        Dim sw As IO.StreamWriter = Nothing
         Try
             ' Keeps only the part after the last backslash, e.g. C:\Logs\a.XLS gives a.XLS.
             Dim FileOnly As String = FileName.Split("\"c)(FileName.Split("\"c).Length - 1)
             Dim FileInfo As New IO.FileInfo(FileName)
             ' Resets attributes such as read-only so an existing file can be overwritten.
             If FileInfo.Exists Then FileInfo.Attributes = IO.FileAttributes.Normal
-            Dim sw As New IO.StreamWriter(FileName, False, System.Text.Encoding.Default)
+            sw = New IO.StreamWriter(FileName, False, System.Text.Encoding.Default)
             ' Device Identifier
             sw.WriteLine("[#I]" & LNG("$200Gerätebeschreibung"))
             sw.WriteLine(_Cp11_Description)
@@ -409,6 +416,9 @@ Public Class CP11View
 
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
+            ' The file is released, and the caller learns that the header is missing.
+            If Not sw Is Nothing Then sw.Close()
+            Throw
         End Try
     End Sub
 
@@ -419,9 +429,10 @@ Public Class CP11View
     ''' <param name="logData">Daten</param>
     Public Sub GenerateData(ByVal FileName As String, ByVal logData As List(Of IxlaVia.CP11.LoggEntry))
         Dim RecCnt As Integer = 1
+        Dim file As IO.StreamWriter = Nothing
         Try
             Dim Line As String
-            Dim file As IO.StreamWriter = IO.File.AppendText(FileName)
+            file = IO.File.AppendText(FileName)
             For Each LogR As IxlaVia.CP11.LoggEntry In logData
                 ' Records dated 2050-01-01 or later are not written.
                 If LogR.TimeStamp >= New DateTime(2050, 1, 1) Then Continue For
@@ -468,7 +479,8 @@ Public Class CP11View
 
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
-
+            ' Closed here too, so a failed write does not keep the file locked.
+            If Not file Is Nothing Then file.Close()
         End Try
     End Sub
     Private Function LNG(ByVal TextConst As String) As String

@@ -157,6 +157,7 @@ Public Class HF1View
         ' Shown only when no port answered.
         Dim f As New frmDeviceNotFound
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Private Sub ReadHf1()

@@ -281,6 +281,7 @@ Public Class IniFile
 
 
             Loop Until StrReader.Peek = -1 Or StringBuffer.IndexOf("[END]") >= 0
+            StrReader.Close()
 
         Else
             'If ini file not found --> No Exception Handling is active 

@@ -68,7 +68,8 @@ Public Class Main
         Try
             For i = 0 To LanguageData.Length - 1
                 If LanguageData(i).IndexOf(Title) >= 0 Then
-                    Do
+                    ' The chapter ends at a blank line or at the last line of the file.
+                    Do While i < LanguageData.Length - 1
                         i = i + 1
                         LanguageBuffer = LanguageData(i)
                         Values = LanguageBuffer.Split(CChar("="))
@@ -82,7 +83,8 @@ Public Class Main
                             End If
                             Exit For
                         End If
-                    Loop Until i = LanguageData.Length Or LanguageData(i) = ""
+                        If LanguageData(i) = "" Then Exit Do
+                    Loop
                 End If
             Next
             If ReturnData = "" Then ReturnData = "   "

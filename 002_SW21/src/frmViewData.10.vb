@@ -436,8 +436,8 @@ Partial Public Class frmViewData
                 Dim Index, SerieIndex, GroupIndex As Integer
                 If Chart1.ChartLabels.LabelsCollection.Count > 0 Then
                     ' Entry 0 is the header. Each label takes 6 entries from 6*i+1 on; for
-                    ' example, label 2 uses entries 13 to 18. The 101 slots hold 16 labels.
-                    ReDim features(100)
+                    ' example, label 2 uses entries 13 to 18, so n labels end at entry 6*n.
+                    ReDim features(6 * Chart1.ChartLabels.LabelsCollection.Count)
                     features(0) = "[#L]"
                     For i = 0 To Chart1.ChartLabels.LabelsCollection.Count - 1
                         GroupIndex = Chart1.ChartLabels(i).AttachMethodData.GroupIndex

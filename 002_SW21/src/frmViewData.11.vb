@@ -111,6 +111,7 @@ Partial Public Class frmViewData
             Chart1.ChartArea.AxisX.Max = sTheTimeMax.ToOADate
 
         End If
+        DlgScaleXAxis.Dispose()
 
     End Sub
 #End Region

@@ -390,6 +390,7 @@ Partial Public Class frmViewData
             ' goes straight on to be written.
             If CBool(CInt(Fi.Attributes) And FileAttributes.ReadOnly And -(Fi.Exists)) Then
                 MsgBox(INI.ReadLanguageFile(Languagefile, "[form.frmViewData]", "003000"))
+                Cursor = Cursors.Default
                 Exit Sub
             End If
             ' False overwrites any existing file. Encoding.Default writes in the system ANSI code
@@ -478,6 +479,8 @@ Partial Public Class frmViewData
             AskToSaveCurrentFile = False
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
+            ' Closed here too, so a failed save does not keep the file locked.
+            If Not Writer Is Nothing Then Writer.Close()
             Cursor = Cursors.Default
         End Try
     End Sub

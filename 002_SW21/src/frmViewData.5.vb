@@ -58,6 +58,9 @@ Partial Public Class frmViewData
                     ReDim LabelList(100)
                     d = 0
                     Do
+                        ' The list grows like the line buffer, so a block of more than 16 labels
+                        ' (6 lines each) still fits.
+                        If d > LabelList.Length - 1 Then ReDim Preserve LabelList(d + 100)
                         LabelList(d) = line(c)
                         d = d + 1
                         line(c) = sr.ReadLine
@@ -333,9 +336,10 @@ Partial Public Class frmViewData
 
                 End If
 
-                ' Series blocks write up to c + 3, so the buffer grows while that room still
-                ' exists. For example, with 51 slots and c = 48 it grows to 99 slots.
-                If c > line.Length - 4 Then
+                ' The next line is stored at c + 1 and a series block there writes up to c + 4,
+                ' so the buffer grows before that room runs out. For example, with 51 slots and
+                ' c = 47 it grows to 98 slots.
+                If c >= line.Length - 4 Then
                     ReDim Preserve line(c + 50)
                 End If
 
@@ -356,6 +360,8 @@ Partial Public Class frmViewData
             MsgBox(INI.ReadLanguageFile(IniFile.Languagefile, "[form.Explorer]", "000020"))
             Me.Close()
         Finally
+            ' Closed on every path, so a file that fails to load is not left open.
+            If Not sr Is Nothing Then sr.Close()
             sr = Nothing
         End Try
     End Sub

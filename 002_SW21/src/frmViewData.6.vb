@@ -144,6 +144,8 @@ Partial Public Class frmViewData
             Dim minDate As Date = Date.MinValue
             Dim dtStr As String
             For Each item As ListViewItem In lwDataTables(tableIndex).Items
+                ' Rows marked "error" are left out of the chart, so they are not checked either.
+                If item.SubItems(1).Text = "error" Then Continue For
                 dtStr = item.SubItems(1).Text & " " & item.SubItems(2).Text
                 If Not Date.TryParse(dtStr, dProv) Then
                     DateOK = False
@@ -170,6 +172,7 @@ Partial Public Class frmViewData
                 minDate = Date.MinValue
                 Dim dtStr2 As String
                 For Each item As ListViewItem In lwDataTables(tableIndex).Items
+                    If item.SubItems(1).Text = "error" Then Continue For
                     dtStr2 = item.SubItems(1).Text & " " & item.SubItems(2).Text
                     If Not Date.TryParse(dtStr2, culture, System.Globalization.DateTimeStyles.None, dProv) Then
                         DateOK2 = False
@@ -249,6 +252,7 @@ Partial Public Class frmViewData
                 ReDim Preserve lbTime(i - 1)
                 ReDim Preserve mValues1(i - 1)
                 ReDim Preserve mValues2(i - 1)
+                ReDim Preserve mValues3(i - 1)
                 ReDim Preserve mValues4(i - 1)
             Catch ex As InvalidCastException
                 For i = 0 To lwDataTables(tableIndex).Items.Count - 1

@@ -85,8 +85,11 @@ Partial Public Class frmViewData
             'zet de chart om in een bitmap en print de bitmap
             Dim drawHeight As Integer
             ' Leaves room below the chart for every footer line plus four more lines. With margin
-            ' height 1000, line height 20 and 3 footer lines this gives 1000 - 7 * 20 = 860.
-            drawHeight = CInt(ev.MarginBounds.Height - ((ChartFooterLines.Count + 4) * Me.printFont.GetHeight(ev.Graphics)))
+            ' height 1000, line height 20 and 3 footer lines this gives 1000 - 7 * 20 = 860. No
+            ' footer list counts as no footer lines.
+            Dim FooterCount As Integer = 0
+            If Not ChartFooterLines Is Nothing Then FooterCount = ChartFooterLines.Count
+            drawHeight = CInt(ev.MarginBounds.Height - ((FooterCount + 4) * Me.printFont.GetHeight(ev.Graphics)))
             Dim bChart As Bitmap = New Bitmap(Chart1.Width, Chart1.Height)
             Chart1.DrawToBitmap(bChart, New Rectangle(0, 0, Chart1.Width, Chart1.Height))
             ' Rotated so the chart's width runs down the page. After this the bitmap is
@@ -102,6 +105,7 @@ Partial Public Class frmViewData
             ' image is drawn without pd_ScalePage's scale, which is then set again for the text.
             If Type.GetType("Mono.Runtime") IsNot Nothing Then ev.Graphics.ResetTransform()
             ev.Graphics.DrawImage(bChart, New Rectangle(50, CInt(y_pos + 30), width, drawHeight))
+            bChart.Dispose()
             pd_ScalePage(sender, ev)
 
             ' Footers start one blank line below the chart.
@@ -165,9 +169,10 @@ Partial Public Class frmViewData
 
             'Calc lines to be printed on last page
             If Not ChartFooterLines Is Nothing Then
-                ' One page for the chart plus the pages for the footer lines, e.g. 70 footers at
-                ' 48 lines per page give 2 + 1 = 3.
-                CousePage = CInt(Math.Ceiling(ChartFooterLines.Count / MaxLines) + 1)
+                ' One page for the chart plus the pages for the footer lines. The two header
+                ' slots leave MaxLines - 2 footers a page, e.g. 70 footers at 48 lines per page
+                ' give 2 + 1 = 3.
+                CousePage = CInt(Math.Ceiling(ChartFooterLines.Count / (MaxLines - 2)) + 1)
             Else
                 CousePage = 1
             End If
@@ -186,6 +191,7 @@ Partial Public Class frmViewData
                 ' of 1000, at most 780.
                 DrawHeight = CInt(Math.Min(Chart1.Height * (1000 / Chart1.Width), 780))
                 ev.Graphics.DrawImage(bChart, New Rectangle(50, CInt(top_margin + 30), DrawHeight, ev.MarginBounds.Height - 60))
+                bChart.Dispose()
             End If
 
             ' Footer lines start on page 2, below the two line slots taken by the page header.
@@ -337,7 +343,8 @@ Partial Public Class frmViewData
                 End If
             Next
             MaxLines = CSng(Math.Round(ev.MarginBounds.Height / Me.printFont.GetHeight(ev.Graphics)) - 2)
-            CousePage = CInt(Math.Ceiling((StatisticText.Lines.Length + 10) / MaxLines))
+            ' The title takes the first two line slots, so a page holds MaxLines - 2 lines.
+            CousePage = CInt(Math.Ceiling((StatisticText.Lines.Length + 10) / (MaxLines - 2)))
 
             'print the Note Title
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(NoteTitle, Me.printFont).Width / 2)

@@ -116,6 +116,9 @@ Partial Public Class frmViewData
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
 
+            ' The job ends here, so the next one starts from its first page.
+            cnt = 0
+            PageNum = 1
         End Try
     End Sub
 
@@ -215,6 +218,9 @@ Partial Public Class frmViewData
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
 
+            ' The job ends here, so the next one starts from its first page.
+            cnt = 0
+            PageNum = 1
         End Try
     End Sub
     Private Sub mnuInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInfo.Click

@@ -303,9 +303,8 @@ Partial Public Class frmViewData
         For j = 0 To Table.Items(0).SubItems.Count - 4
             For i = 0 To Table.Items.Count - 1
                 ' A cell counts as in alarm only when its BackColor is exactly red by ARGB value.
-                ' Because of the i < Count - 1 test the last row always takes the Else branch, so
-                ' a run still open there is closed with stop_ = i - 1.
-                If Table.Items(i).SubItems(j + 3).BackColor.ToArgb = Color.Red.ToArgb And i < Table.Items.Count - 1 Then
+                ' A run still open at the last row is closed after the loop.
+                If Table.Items(i).SubItems(j + 3).BackColor.ToArgb = Color.Red.ToArgb Then
                     If inAlarm = False Then
                         inAlarm = True
                         start = i
@@ -347,6 +346,7 @@ Partial Public Class frmViewData
             ' This handles a run that is still open after the loop, ending it at the last row.
             If inAlarm Then
                 stop_ = Table.Items.Count - 1
+                inAlarm = False
                 statistic = CalculateStatistik(Table, start, stop_)
                 total_count += stop_ - start + 1
 

@@ -287,7 +287,7 @@ Public Class CL11
     End Function
 
     Public Function StopLogging() As Boolean
-        Dim command(0 To 2) As Byte
+        Dim command(0 To 1) As Byte
         Try
             command(0) = &H51       'Q
             command(1) = CalcLrc(command, 1)

@@ -128,8 +128,13 @@ Public Class Communication
                 If Port = ePortType.COM Then
                     ' The RS232 offset in effect at this moment is handed to the new driver.
                     Driver.Add(New RS232(Address, m_RS232TimeoutOffset))
+                    Index = Driver.Count - 1
+                Else
+                    ' Only COM ports have a driver, so no other port type can be opened.
+                    Open = -1
+                    counter = 0
+                    Exit Function
                 End If
-                Index = Driver.Count - 1
             End If
             ' Port öffnen
             Dim Ret As eOpenResult
