@@ -22,7 +22,7 @@ Partial Public Class RoChart
     ''' <summary>Y value of graph n at X: the last sample at or before X, Nothing outside its data or in a gap.</summary>
     Private Function ValueAt(ByVal n As Integer, ByVal X As Double) As Object
         Dim s As ChartDataSeries = Series(n)
-        Dim Hole As Double = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
+        Dim Hole As Double = ChartGroups(Graphs(n).YAxis).ChartData.Hole
         Dim Found As Object = Nothing
         Dim Y As Double
         If s.X.Length > 0 Then
@@ -47,7 +47,7 @@ Partial Public Class RoChart
     ''' <summary>Distance in pixels from (px, py) to the line of graph n.</summary>
     Private Function GraphDistance(ByVal n As Integer, ByVal px As Integer, ByVal py As Integer) As Double
         Dim s As ChartDataSeries = Series(n)
-        Dim Group As ChartGroup = ChartGroups(GraphSettings1(n).YAxis)
+        Dim Group As ChartGroup = ChartGroups(Graphs(n).YAxis)
         Dim Best As Double = Double.MaxValue
         Dim x0, y0, x1, y1 As Integer
         Dim dx, dy, t As Double
@@ -106,7 +106,7 @@ Partial Public Class RoChart
         SelectedGraph = -1
         If SelectedLabel < 0 Then SelectedGraph = GraphAt(px, py)
         For n As Integer = 0 To GraphCount() - 1
-            GraphSettings1(n).IsSelected = (n = SelectedGraph)
+            Graphs(n).IsSelected = (n = SelectedGraph)
         Next
         Me.Invalidate()
     End Sub
@@ -121,11 +121,11 @@ Partial Public Class RoChart
         ClickEventMode = eClickEvent.SelectGraph
         n = GraphAt(px, py)
         If n < 0 Or SelectedLabel < 0 Then Exit Sub
-        ChartGroups(GraphSettings1(n).YAxis).CoordToDataCoord(px, py, x, y)
+        ChartGroups(Graphs(n).YAxis).CoordToDataCoord(px, py, x, y)
         Value = ValueAt(n, x)
         Lbl = ChartLabels(SelectedLabel)
-        Lbl.AttachMethodData.GroupIndex = GraphSettings1(n).YAxis
-        Lbl.AttachMethodData.SeriesIndex = GraphSettings1(n).SeriesIndex
+        Lbl.AttachMethodData.GroupIndex = Graphs(n).YAxis
+        Lbl.AttachMethodData.SeriesIndex = Graphs(n).SeriesIndex
         Lbl.AttachMethodData.X = x
         If Value Is Nothing Then
             Lbl.AttachMethodData.Y = y
@@ -227,7 +227,7 @@ Partial Public Class RoChart
     ''' <summary>The selected graph in SelectedStyle, inside the plot area.</summary>
     Private Sub DrawSelectedGraph(ByVal gr As Graphics, ByVal r As Rectangle)
         Dim s As ChartDataSeries = Series(SelectedGraph)
-        Dim Group As ChartGroup = ChartGroups(GraphSettings1(SelectedGraph).YAxis)
+        Dim Group As ChartGroup = ChartGroups(Graphs(SelectedGraph).YAxis)
         Dim Points As New List(Of Point)
         Dim px, py As Integer
         Dim OldClip As Region = gr.Clip
@@ -263,7 +263,7 @@ Partial Public Class RoChart
         For n As Integer = 0 To GraphCount() - 1
             If IsShown(n) Then
                 Value = ValueAt(n, x)
-                If Value IsNot Nothing Then Text &= vbCrLf & GraphSettings1(n).Name & ": " & Format(Value, "0.0#") & " " & GraphSettings1(n).Unit
+                If Value IsNot Nothing Then Text &= vbCrLf & Graphs(n).Name & ": " & Format(Value, "0.0#") & " " & Graphs(n).Unit
             End If
         Next
         Size = gr.MeasureString(Text, Me.Font)
@@ -301,9 +301,9 @@ Partial Public Class RoChart
             MenuItemDefaultView.Text = Txt.txtDefaultView
             MenuItemShowRoller.Text = Txt.txtShowRoller
             MenuItemShowRoller.Checked = CurrentUtil = eUtil.Roller
-            MenuItemHideGraph.Text = Txt.txtShowGraph
-            MenuItemHideGraph.Enabled = Graph
-            MenuItemHideGraph.Checked = False
+            MenuItemShowGraph.Text = Txt.txtShowGraph
+            MenuItemShowGraph.Enabled = Graph
+            MenuItemShowGraph.Checked = False
             MenuItemShowExclusive.Text = Txt.txtShowExclusive
             MenuItemShowExclusive.Enabled = Graph
             MenuItemShowAll.Text = Txt.txtShowAll
@@ -311,9 +311,9 @@ Partial Public Class RoChart
             MenuItemShowAlarm.Enabled = False
             MenuItemShowAlarm.Checked = False
             If Graph Then
-                MenuItemHideGraph.Checked = IsShown(SelectedGraph)
-                MenuItemShowAlarm.Enabled = GraphSettings1(SelectedGraph).AlertEnable
-                MenuItemShowAlarm.Checked = GraphSettings1(SelectedGraph).ShowAlert
+                MenuItemShowGraph.Checked = IsShown(SelectedGraph)
+                MenuItemShowAlarm.Enabled = Graphs(SelectedGraph).AlertEnable
+                MenuItemShowAlarm.Checked = Graphs(SelectedGraph).ShowAlert
             End If
             MenuItemAddLabel.Text = Txt.txtAddLabel
             MenuItemAttachLabel.Text = Txt.txtAttachLabel
@@ -331,7 +331,7 @@ Partial Public Class RoChart
                 If Lbl Then OrientationItems(i).Checked = ChartLabels(SelectedLabel).Compass = Orientations(i)
                 MenuItemLabelOrientation.MenuItems.Add(OrientationItems(i))
             Next
-            ContextMenu1.MenuItems.AddRange(New MenuItem() {MenuItemDefaultView, MenuItemShowRoller, New MenuItem("-"), MenuItemHideGraph,
+            ContextMenu1.MenuItems.AddRange(New MenuItem() {MenuItemDefaultView, MenuItemShowRoller, New MenuItem("-"), MenuItemShowGraph,
                 MenuItemShowExclusive, MenuItemShowAll, MenuItemShowAlarm, New MenuItem("-"), MenuItemAddLabel, MenuItemAttachLabel,
                 MenuItemEditLabel, MenuItemDeleteLabel, MenuItemLabelOrientation})
         Catch ex As Exception
@@ -352,7 +352,7 @@ Partial Public Class RoChart
     End Sub
 
     Private Sub SetVisible(ByVal n As Integer, ByVal State As GraphSettings.eVisibleState)
-        GraphSettings1(n).VisibleState = State
+        Graphs(n).VisibleState = State
         If State = GraphSettings.eVisibleState.Unvisible Then
             Series(n).Display = SeriesDisplayEnum.Exclude
         Else
@@ -361,7 +361,7 @@ Partial Public Class RoChart
         UpdateAlarmZone(n)
     End Sub
 
-    Private Sub MenuItemHideGraph_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemHideGraph.Click
+    Private Sub MenuItemShowGraph_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowGraph.Click
         If IsShown(SelectedGraph) Then
             SetVisible(SelectedGraph, GraphSettings.eVisibleState.Unvisible)
         Else
@@ -386,7 +386,7 @@ Partial Public Class RoChart
         Dim Hole As Double
         Dim s As ChartDataSeries
         For n As Integer = 0 To GraphCount() - 1
-            Hole = ChartGroups(GraphSettings1(n).YAxis).ChartData.Hole
+            Hole = ChartGroups(Graphs(n).YAxis).ChartData.Hole
             s = Series(n)
             For i As Integer = 0 To s.Y.Length - 1
                 If s.Y(i) <> Hole Then
@@ -399,7 +399,7 @@ Partial Public Class RoChart
     End Sub
 
     Private Sub MenuItemShowAlarm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemShowAlarm.Click
-        GraphSettings1(SelectedGraph).ShowAlert = Not GraphSettings1(SelectedGraph).ShowAlert
+        Graphs(SelectedGraph).ShowAlert = Not Graphs(SelectedGraph).ShowAlert
         UpdateAlarmZone(SelectedGraph)
     End Sub
 

@@ -44,20 +44,20 @@ Partial Public Class RoChart
                 Series.Display = SeriesDisplayEnum.Show
             End If
 
-            ReDim Preserve GraphSettings1(n)
-            GraphSettings1(n) = New GraphSettings
-            GraphSettings1(n).YAxis = Group
-            GraphSettings1(n).YAxisIsSwitched = GraphSettings.YAxisIsSwitched
-            GraphSettings1(n).SeriesIndex = ChartGroups(Group).ChartData.SeriesList.Count - 1
-            GraphSettings1(n).VisibleState = GraphSettings.VisibleState
-            GraphSettings1(n).AlertLow = GraphSettings.AlertLow
-            GraphSettings1(n).AlertHigh = GraphSettings.AlertHigh
-            GraphSettings1(n).AlertEnable = GraphSettings.AlertEnable
-            GraphSettings1(n).ShowAlert = GraphSettings.ShowAlert
-            GraphSettings1(n).Description = GraphSettings.Description
-            GraphSettings1(n).Name = GraphSettings.Name
-            GraphSettings1(n).Unit = GraphSettings.Unit
-            GraphSettings1(n).XOffset = 0
+            ReDim Preserve Graphs(n)
+            Graphs(n) = New GraphSettings
+            Graphs(n).YAxis = Group
+            Graphs(n).YAxisIsSwitched = GraphSettings.YAxisIsSwitched
+            Graphs(n).SeriesIndex = ChartGroups(Group).ChartData.SeriesList.Count - 1
+            Graphs(n).VisibleState = GraphSettings.VisibleState
+            Graphs(n).AlertLow = GraphSettings.AlertLow
+            Graphs(n).AlertHigh = GraphSettings.AlertHigh
+            Graphs(n).AlertEnable = GraphSettings.AlertEnable
+            Graphs(n).ShowAlert = GraphSettings.ShowAlert
+            Graphs(n).Description = GraphSettings.Description
+            Graphs(n).Name = GraphSettings.Name
+            Graphs(n).Unit = GraphSettings.Unit
+            Graphs(n).XOffset = 0
             ReDim Preserve sOriginalData(n)
             sOriginalData(n).XData = CType(X.Clone(), Double())
             sOriginalData(n).YData = CType(Y.Clone(), Single())
@@ -75,7 +75,7 @@ Partial Public Class RoChart
 
     ''' <summary>Series of the n-th graph added.</summary>
     Private Function Series(ByVal n As Integer) As ChartDataSeries
-        Return ChartGroups(GraphSettings1(n).YAxis).ChartData.SeriesList(GraphSettings1(n).SeriesIndex)
+        Return ChartGroups(Graphs(n).YAxis).ChartData.SeriesList(Graphs(n).SeriesIndex)
     End Function
 
     Private Function GraphCount() As Integer
@@ -88,7 +88,7 @@ Partial Public Class RoChart
 
     ''' <summary>The alarm zone of graph n shows while its alert is enabled and shown and the graph is visible.</summary>
     Private Sub UpdateAlarmZone(ByVal n As Integer)
-        ChartArea.PlotArea.AlarmZones(n).Visible = GraphSettings1(n).AlertEnable And GraphSettings1(n).ShowAlert And IsShown(n)
+        ChartArea.PlotArea.AlarmZones(n).Visible = Graphs(n).AlertEnable And Graphs(n).ShowAlert And IsShown(n)
     End Sub
 
     ''' <summary>Pixel rectangle of the plot area.</summary>
@@ -103,7 +103,7 @@ Partial Public Class RoChart
             ChartGroups.Group1.ChartData.SeriesList.Clear()
             ChartLabels.LabelsCollection.Clear()
             ChartArea.PlotArea.AlarmZones.Clear()
-            GraphSettings1 = New GraphSettings(0) {}
+            Graphs = New GraphSettings(0) {}
             sOriginalData = Nothing
             SelectedGraph = -1
             SelectedLabel = -1
@@ -259,7 +259,7 @@ Partial Public Class RoChart
                     End If
                 Next
                 Series(n).X.CopyDataIn(X)
-                GraphSettings1(n).XOffset = X(0) - sOriginalData(n).XData(0)
+                Graphs(n).XOffset = X(0) - sOriginalData(n).XData(0)
             Next
             ZoomInit()
         Catch ex As Exception
@@ -273,7 +273,7 @@ Partial Public Class RoChart
             If sOriginalData Is Nothing Then Exit Sub
             For n As Integer = 0 To sOriginalData.Length - 1
                 Series(n).X.CopyDataIn(sOriginalData(n).XData)
-                GraphSettings1(n).XOffset = 0
+                Graphs(n).XOffset = 0
             Next
             ZoomInit()
         Catch ex As Exception

@@ -3,10 +3,6 @@ Imports C1.Win.C1Chart
 Partial Public Class RoChart
     Inherits C1Chart
 
-#Region "Events"
-
-#End Region
-
 #Region "Private definitions"
 
     Private WithEvents tmrReScaleTimer As New System.Windows.Forms.Timer
@@ -17,7 +13,7 @@ Partial Public Class RoChart
     Private WithEvents txtScaleY2Max As New System.Windows.Forms.TextBox
     Private Zoom As New clZoom
     Private WithEvents ContextMenu1 As New System.Windows.Forms.ContextMenu
-    Private WithEvents MenuItemHideGraph As New System.Windows.Forms.MenuItem
+    Private WithEvents MenuItemShowGraph As New System.Windows.Forms.MenuItem
     Private WithEvents MenuItemShowExclusive As New System.Windows.Forms.MenuItem
     Private WithEvents MenuItemShowAll As New System.Windows.Forms.MenuItem
     Private WithEvents MenuItemShowRoller As New System.Windows.Forms.MenuItem
@@ -39,7 +35,7 @@ Partial Public Class RoChart
     ''' <summary>
     ''' Starts with one element, index 0.
     ''' </summary>
-    Private GraphSettings1() As GraphSettings = New GraphSettings(0) {}
+    Private Graphs() As GraphSettings = New GraphSettings(0) {}
     Private Const SELECT_GRAPH_DIST As Integer = 16
 
 #End Region
@@ -131,10 +127,10 @@ Partial Public Class RoChart
             Settings.GraphStyle(15).LineStyle = C1.Win.C1Chart.LinePatternEnum.Solid
             Settings.GraphStyle(15).Thickness = 1
             Settings.GraphStyle(15).Symbol = C1.Win.C1Chart.SymbolShapeEnum.None
-            Settings.GraphStyle(SELECT_GRAPH_DIST).Color = System.Drawing.Color.DarkOliveGreen
-            Settings.GraphStyle(SELECT_GRAPH_DIST).LineStyle = C1.Win.C1Chart.LinePatternEnum.Solid
-            Settings.GraphStyle(SELECT_GRAPH_DIST).Thickness = 1
-            Settings.GraphStyle(SELECT_GRAPH_DIST).Symbol = C1.Win.C1Chart.SymbolShapeEnum.None
+            Settings.GraphStyle(16).Color = System.Drawing.Color.DarkOliveGreen
+            Settings.GraphStyle(16).LineStyle = C1.Win.C1Chart.LinePatternEnum.Solid
+            Settings.GraphStyle(16).Thickness = 1
+            Settings.GraphStyle(16).Symbol = C1.Win.C1Chart.SymbolShapeEnum.None
             Settings.GraphStyle(17).Color = System.Drawing.Color.DarkOrange
             Settings.GraphStyle(17).LineStyle = C1.Win.C1Chart.LinePatternEnum.Solid
             Settings.GraphStyle(17).Thickness = 1
@@ -228,11 +224,11 @@ Partial Public Class RoChart
             Me.Controls.Add(txtScaleY2Max)
             Me.Controls.Add(txtScaleY2Min)
 
-            ' Equals Single.MaxValue. C1Chart treats a data value equal to Hole as missing, so a
-            ' sample stored as Single.MaxValue leaves a gap in the line rather than a spike. Both
-            ' groups use the same marker, so either Y axis can hold gaps.
-            ChartGroups.Group0.ChartData.Hole = 3.4028234663852886E+38
-            ChartGroups.Group1.ChartData.Hole = 3.4028234663852886E+38
+            ' C1Chart treats a data value equal to Hole as missing, so a sample stored as
+            ' Single.MaxValue leaves a gap in the line rather than a spike. Both groups use the
+            ' same marker, so either Y axis can hold gaps.
+            ChartGroups.Group0.ChartData.Hole = Single.MaxValue
+            ChartGroups.Group1.ChartData.Hole = Single.MaxValue
 
 
         Catch ex As Exception
@@ -302,10 +298,9 @@ Partial Public Class RoChart
             Me.Controls.Add(txtScaleY2Max)
             Me.Controls.Add(txtScaleY2Min)
 
-            ' Same gap marker as the other constructor (Single.MaxValue), set on both chart
-            ' groups.
-            ChartGroups.Group0.ChartData.Hole = 3.4028234663852886E+38
-            ChartGroups.Group1.ChartData.Hole = 3.4028234663852886E+38
+            ' Same gap marker as the other constructor, set on both chart groups.
+            ChartGroups.Group0.ChartData.Hole = Single.MaxValue
+            ChartGroups.Group1.ChartData.Hole = Single.MaxValue
             WorkingMode = Mode
             Settings = InitData
 
