@@ -152,7 +152,7 @@ Partial Public Class frmViewData
         Dim left_margin As Single
         Dim top_margin As Single
         Dim x_pos As Single
-        Dim CousePage As Integer
+        Dim PageCount As Integer
         Dim DrawHeight As Integer
         Dim LineHeight As Single = 0.0
         Static CurrentPage As Integer = 1
@@ -172,13 +172,13 @@ Partial Public Class frmViewData
                 ' One page for the chart plus the pages for the footer lines. The two header
                 ' slots leave MaxLines - 2 footers a page, e.g. 70 footers at 48 lines per page
                 ' give 2 + 1 = 3.
-                CousePage = CInt(Math.Ceiling(ChartFooterLines.Count / (MaxLines - 2)) + 1)
+                PageCount = CInt(Math.Ceiling(ChartFooterLines.Count / (MaxLines - 2)) + 1)
             Else
-                CousePage = 1
+                PageCount = 1
             End If
 
             'print header
-            text = ReadLanguageFile(Languagefile, "[form.frmViewData]", "000020") & " " & Format(CurrentPage, "0") & "/" & Format(CousePage, "0") 'page
+            text = ReadLanguageFile(Languagefile, "[form.frmViewData]", "000020") & " " & Format(CurrentPage, "0") & "/" & Format(PageCount, "0") 'page
             LineHeight = top_margin + (0 * Me.printFont.GetHeight(ev.Graphics))
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(text, Me.printFont).Width / 2)
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, x_pos, LineHeight, New StringFormat())
@@ -245,7 +245,7 @@ Partial Public Class frmViewData
         Dim top_margin As Single
         Dim y_pos As Single = 0.0
         Dim x_pos As Single
-        Dim CousePage As Integer
+        Dim PageCount As Integer
         Dim print_line As Integer = 0
         Static CurrentPage As Integer = 1
         ' Static, so the position in the notes survives between pages. It is reset only after the
@@ -257,7 +257,7 @@ Partial Public Class frmViewData
 
         Try
             MaxLines = CSng(Math.Round(ev.MarginBounds.Height / Me.printFont.GetHeight(ev.Graphics)) - 2)
-            CousePage = CInt(Math.Ceiling((NotesText.Lines.Length + 10) / MaxLines))
+            PageCount = CInt(Math.Ceiling((NotesText.Lines.Length + 10) / MaxLines))
 
             While print_line < MaxLines And NoteLine < (NotesText.Lines.Length + 10)
 
@@ -282,7 +282,7 @@ Partial Public Class frmViewData
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, left_margin, y_pos, New StringFormat())
 
             'print the page
-            text = Format(CurrentPage, "0") & "/" & Format(CousePage, "0")
+            text = Format(CurrentPage, "0") & "/" & Format(PageCount, "0")
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(text, Me.printFont).Width / 2)
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, x_pos, y_pos, New StringFormat())
 
@@ -318,7 +318,7 @@ Partial Public Class frmViewData
         Dim top_margin As Single
         Dim y_pos As Single = 0.0
         Dim x_pos As Single
-        Dim CousePage As Integer
+        Dim PageCount As Integer
         ' Starting at 2 keeps the first two line slots free for the title drawn at the top margin.
         Dim print_line As Integer = 2
         Static CurrentPage As Integer = 1
@@ -344,7 +344,7 @@ Partial Public Class frmViewData
             Next
             MaxLines = CSng(Math.Round(ev.MarginBounds.Height / Me.printFont.GetHeight(ev.Graphics)) - 2)
             ' The title takes the first two line slots, so a page holds MaxLines - 2 lines.
-            CousePage = CInt(Math.Ceiling((StatisticText.Lines.Length + 10) / (MaxLines - 2)))
+            PageCount = CInt(Math.Ceiling((StatisticText.Lines.Length + 10) / (MaxLines - 2)))
 
             'print the Note Title
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(NoteTitle, Me.printFont).Width / 2)
@@ -372,7 +372,7 @@ Partial Public Class frmViewData
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, left_margin, y_pos, New StringFormat())
 
             'print the page
-            text = Format(CurrentPage, "0") & "/" & Format(CousePage, "0")
+            text = Format(CurrentPage, "0") & "/" & Format(PageCount, "0")
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(text, Me.printFont).Width / 2)
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, x_pos, y_pos, New StringFormat())
 
@@ -487,7 +487,7 @@ Partial Public Class frmViewData
         Dim top_margin As Single
         Dim y_pos As Single = 0.0
         Dim x_pos As Single
-        Dim CousePage As Integer
+        Dim PageCount As Integer
         Dim print_line As Integer = 0
         Static CurrentPage As Integer = 1
         ' PrintLine is Static, so it carries the running line position from one PrintPage call to
@@ -512,7 +512,7 @@ Partial Public Class frmViewData
             MaxLines = CSng(Math.Round(ev.MarginBounds.Height / Me.printFont.GetHeight(ev.Graphics)) - 2)
             ' The ten extra lines are blank padding after the table, e.g. 12 header lines and 80
             ' rows give 102 lines, which is 3 pages at 48 lines each.
-            CousePage = CInt(Math.Ceiling((TotalHeaderLines + Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items.Count + 10) / MaxLines))
+            PageCount = CInt(Math.Ceiling((TotalHeaderLines + Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items.Count + 10) / MaxLines))
 
             While print_line < MaxLines And PrintLine < (TotalHeaderLines + Me.lwDataTables(Me.TabControl1.SelectedIndex - 1).Items.Count + 10)
 
@@ -573,7 +573,7 @@ Partial Public Class frmViewData
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, left_margin, y_pos, New StringFormat())
 
             'print the page
-            text = Format(CurrentPage, "0") & "/" & Format(CousePage, "0")
+            text = Format(CurrentPage, "0") & "/" & Format(PageCount, "0")
             x_pos = CSng(ev.MarginBounds.Left + (ev.MarginBounds.Right - ev.MarginBounds.Left) / 2 - ev.Graphics.MeasureString(text, Me.printFont).Width / 2)
             ev.Graphics.DrawString(text, Me.printFont, System.Drawing.Brushes.Black, x_pos, y_pos, New StringFormat())
 

@@ -231,9 +231,9 @@ Partial Public Class frmViewData
     Private Sub mnuHelpIndex_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpIndex.Click
         Try
             ' Opens the manual as the main window's Help does.
-            Dim lang() As String = IO.Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
-            If lang.Length > 0 Then
-                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & lang(0).Replace("\", "/") & """") Else Process.Start(lang(0))
+            Dim Manuals() As String = IO.Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
+            If Manuals.Length > 0 Then
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & Manuals(0).Replace("\", "/") & """") Else Process.Start(Manuals(0))
             End If
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)

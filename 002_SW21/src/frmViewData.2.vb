@@ -1,4 +1,0 @@
-Partial Public Class frmViewData
-    Inherits System.Windows.Forms.Form
-
-End Class
