@@ -117,7 +117,7 @@ Public Class StartTests
             IO.File.Delete(German)
             DeleteSavedSettings()
             GetType(SW21.My.MySettings).GetField("defaultInstance", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Saved)
-            SW21.Main.ReadLanguageFromResources()
+            SW21.Main.ReadLanguageFromFile()
         End Try
     End Sub
 
@@ -154,7 +154,7 @@ Public Class StartTests
         Using Boxes As New Dialogs()
             Assert.Equal("?", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000300"))
         End Using
-        SW21.Main.ReadLanguageFromResources()
+        SW21.Main.ReadLanguageFromFile()
         Assert.Equal("File", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000300"))
         Assert.Equal("Chart", SW21.Main.ReadLanguageFile("[form.frmViewData]", "000600"))
         Assert.Equal("CO2 = PPM", SW21.Main.ReadLanguageFile("[form.AzDevice]", "000212"))

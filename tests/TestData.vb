@@ -49,7 +49,7 @@ Public Module TestData
 
     Public Sub LoadProgramFiles()
         SW21.IniFile.ReadIniFile()
-        SW21.Main.ReadLanguageFromResources()
+        SW21.Main.ReadLanguageFromFile()
     End Sub
 
     ''' <summary>
@@ -83,9 +83,9 @@ Public Module TestData
         Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), Name)
         Dim View As New SW21.CL11View()
         Dim Secs As Integer = CInt((Start - #1/1/2000#).TotalSeconds)
-        SetField(View, "_Cp11_Description", "Store")
-        SetField(View, "_CP11_Version", "2.00")
-        SetField(View, "_CP11_Settings", New SW21.IxlaVia.CL11.LoggSettings(New Byte() {0, 0, 0, 0, 0, &HE, &H10, 0, CByte(Count), &H43}))
+        SetField(View, "_CL11_Description", "Store")
+        SetField(View, "_CL11_Version", "2.00")
+        SetField(View, "_CL11_Settings", New SW21.IxlaVia.CL11.LoggSettings(New Byte() {0, 0, 0, 0, 0, &HE, &H10, 0, CByte(Count), &H43}))
         View.GenerateHeader(Path)
         Dim Records As New List(Of SW21.IxlaVia.CL11.LoggEntry)
         For i As Integer = 0 To Count - 1

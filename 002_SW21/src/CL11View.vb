@@ -5,10 +5,10 @@ Public Class CL11View
 
 #Region "Vars"
     Private _DesktopDevice As IxlaVia.CL11
-    Private _Cp11_Description As String
-    Private _CP11_Version As String
-    Private _CP11_Settings As IxlaVia.CL11.LoggSettings
-    Private _CP11Time As DateTime
+    Private _CL11_Description As String
+    Private _CL11_Version As String
+    Private _CL11_Settings As IxlaVia.CL11.LoggSettings
+    Private _CL11Time As DateTime
     Private _DownloadFileName As String
     Private _AbortDownload As Boolean
     Private _DownloadThread As System.Threading.Thread
@@ -116,8 +116,8 @@ Public Class CL11View
 #End Region
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        _CP11Time = _CP11Time.AddSeconds(1)
-        lblTimeCL11.Text = _CP11Time.ToString
+        _CL11Time = _CL11Time.AddSeconds(1)
+        lblTimeCL11.Text = _CL11Time.ToString
     End Sub
 
     Private Sub SearchCl11()
@@ -156,36 +156,36 @@ Public Class CL11View
         ' Stopped so the stale time is not advanced while the device is read again.
         Timer1.Stop()
 
-        _CP11_Version = _DesktopDevice.ReadVersion()
+        _CL11_Version = _DesktopDevice.ReadVersion()
         ' One retry. An empty version is treated as no reply.
-        If _CP11_Version = "" Then
-            _CP11_Version = _DesktopDevice.ReadVersion()
+        If _CL11_Version = "" Then
+            _CL11_Version = _DesktopDevice.ReadVersion()
         End If
 
 
-        If _CP11_Version = "" Then
+        If _CL11_Version = "" Then
             MsgBox(frmAzDevices.LNG("$100Kommunikationsfehler"))
             Exit Sub
         End If
-        _Cp11_Description = _DesktopDevice.ReadIdentifier()
-        _CP11_Settings = _DesktopDevice.ReadLoggSettings()
+        _CL11_Description = _DesktopDevice.ReadIdentifier()
+        _CL11_Settings = _DesktopDevice.ReadLoggSettings()
 
-        txtDescriptionCl11.Text = _Cp11_Description
-        lblVersionCL11.Text = _CP11_Version
+        txtDescriptionCl11.Text = _CL11_Description
+        lblVersionCL11.Text = _CL11_Version
 
-        _CP11Time = _DesktopDevice.ReadClock()
+        _CL11Time = _DesktopDevice.ReadClock()
 
         ' The timer advances the time locally once per second instead of rereading it. A clock at
         ' or before 2000-01-01 is shown but not advanced.
-        If _CP11Time > New Date(2000, 1, 1) Then Timer1.Start()
+        If _CL11Time > New Date(2000, 1, 1) Then Timer1.Start()
 
-        lblTimeCL11.Text = _CP11Time.ToString
+        lblTimeCL11.Text = _CL11Time.ToString
 
         ' Without settings, the device links stay disabled. Those handlers read
-        ' _CP11_Settings.Unit, so they depend on this step.
-        If Not _CP11_Settings Is Nothing Then
-            Me.dtpIntervalCl11.Value = New DateTime(2000, 1, 1).Add(_CP11_Settings.Interval)
-            lblLoggCountCl11.Text = _CP11_Settings.RecordCount
+        ' _CL11_Settings.Unit, so they depend on this step.
+        If Not _CL11_Settings Is Nothing Then
+            Me.dtpIntervalCl11.Value = New DateTime(2000, 1, 1).Add(_CL11_Settings.Interval)
+            lblLoggCountCl11.Text = _CL11_Settings.RecordCount
             SetLinkLabelsEnabled(True)
         End If
 
@@ -201,10 +201,10 @@ Public Class CL11View
             If FileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 _DownloadFileName = FileDialog.FileName
 
-                _Cp11_Description = _DesktopDevice.ReadIdentifier()
-                _CP11_Version = _DesktopDevice.ReadVersion()
-                _CP11_Settings = _DesktopDevice.ReadLoggSettings()
-                If _Cp11_Description = "" Or _CP11_Version = "" Or _CP11_Settings Is Nothing Then
+                _CL11_Description = _DesktopDevice.ReadIdentifier()
+                _CL11_Version = _DesktopDevice.ReadVersion()
+                _CL11_Settings = _DesktopDevice.ReadLoggSettings()
+                If _CL11_Description = "" Or _CL11_Version = "" Or _CL11_Settings Is Nothing Then
                     MsgBox(frmAzDevices.LNG("$100Kommunikationsfehler"))
                 Else
                     Panel1.Visible = True
@@ -213,7 +213,7 @@ Public Class CL11View
                     ' as an Object. The settings were read again just above, so the count is
                     ' current.
                     _DownloadThread = New Threading.Thread(AddressOf _DesktopDevice.ReadLoggData)
-                    _DownloadThread.Start(_CP11_Settings.RecordCount)
+                    _DownloadThread.Start(_CL11_Settings.RecordCount)
 
                 End If
 
@@ -255,13 +255,13 @@ Public Class CL11View
     Private Sub llUptateTimeCl11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llUptateTimeCl11.LinkClicked
         ' Only Yes writes the clock. No and Cancel leave it unchanged.
         If MsgBox(frmAzDevices.LNG("$106Zeit aktualisieren?"), MsgBoxStyle.YesNoCancel) = MsgBoxResult.Yes Then
-            _CP11Time = _DesktopDevice.WriteClock(Now)
-            lblTimeCL11.Text = _CP11Time.ToString
+            _CL11Time = _DesktopDevice.WriteClock(Now)
+            lblTimeCL11.Text = _CL11Time.ToString
         End If
     End Sub
 
     Private Sub llChangeIntervallCl11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llChangeIntervallCl11.LinkClicked
-        _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CP11_Settings.Unit, IxlaVia.CL11.StartMode.NoStart)
+        _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CL11_Settings.Unit, IxlaVia.CL11.StartMode.NoStart)
     End Sub
 
     Private Sub llStartCL11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llStartCL11.LinkClicked
@@ -271,9 +271,9 @@ Public Class CL11View
         ask = MsgBox(frmAzDevices.LNG("$408Memory Löschen?"), MsgBoxStyle.YesNoCancel)
 
         If ask = MsgBoxResult.Yes Then
-            _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CP11_Settings.Unit, IxlaVia.CL11.StartMode.StartAndClear)
+            _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CL11_Settings.Unit, IxlaVia.CL11.StartMode.StartAndClear)
         ElseIf ask = MsgBoxResult.No Then
-            _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CP11_Settings.Unit, IxlaVia.CL11.StartMode.Start)
+            _DesktopDevice.WriteInterval(Me.dtpIntervalCl11.Value.TimeOfDay, _CL11_Settings.Unit, IxlaVia.CL11.StartMode.Start)
         End If
     End Sub
 
@@ -331,7 +331,7 @@ Public Class CL11View
                 Return
             End If
 
-            ProgressBar1.Maximum = _CP11_Settings.RecordCount
+            ProgressBar1.Maximum = _CL11_Settings.RecordCount
             ' The value is clamped to Maximum, so a progress above RecordCount cannot exceed the
             ' bar's range.
             ProgressBar1.Value = Math.Min(ProgressBar1.Maximum, e.Progress)
@@ -383,14 +383,14 @@ Public Class CL11View
             swr = New StreamWriter(FileName, False, System.Text.Encoding.Default)
 
             swr.WriteLine("[#I]" & LNG("$200Gerätebeschreibung"))
-            swr.WriteLine(_Cp11_Description)
+            swr.WriteLine(_CL11_Description)
             swr.WriteLine()
 
             swr.WriteLine("[#S]" & LNG("$201Geräte Info"))
-            swr.WriteLine(LNG("$202Version") & " = " & _CP11_Version)
+            swr.WriteLine(LNG("$202Version") & " = " & _CL11_Version)
             swr.WriteLine(LNG("$203Serienummmer") & " = " & "CL11")
             swr.WriteLine(LNG("$204Dateiname") & " = " & ShortName)
-            swr.WriteLine(LNG("$205Intervall") & " = " & _CP11_Settings.Interval.ToString)
+            swr.WriteLine(LNG("$205Intervall") & " = " & _CL11_Settings.Interval.ToString)
             swr.WriteLine()
 
             swr.WriteLine("[#1]")
@@ -400,7 +400,7 @@ Public Class CL11View
             swr.WriteLine()
 
             swr.WriteLine("[#2]")
-            swr.WriteLine(LNG("$209Temperatur") & " = " & IIf(_CP11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, "°C", "°F"))
+            swr.WriteLine(LNG("$209Temperatur") & " = " & IIf(_CL11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, "°C", "°F"))
             swr.WriteLine(LNG("$207Alarm unten") & " = -.-")
             swr.WriteLine(LNG("$208Alarn oben") & " = -.-")
             swr.WriteLine()
@@ -412,7 +412,7 @@ Public Class CL11View
             swr.WriteLine()
 
             swr.WriteLine("[#4]")
-            swr.WriteLine(LNG("$411Temperatur") & " = " & IIf(_CP11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, "°C", "°F"))
+            swr.WriteLine(LNG("$411Temperatur") & " = " & IIf(_CL11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, "°C", "°F"))
             swr.WriteLine(LNG("$207Alarm unten") & " = -.-")
             swr.WriteLine(LNG("$208Alarn oben") & " = -.-")
             swr.WriteLine()
@@ -473,7 +473,7 @@ Public Class CL11View
         Try
             Dim textdata As String
             Dim LineEntry As IxlaVia.CL11.LoggEntry
-            Dim tempValue As Single, tempCo2 As Single
+            Dim tempValue As Single, tempTex As Single
 
             ' AppendText adds to the end of the file, after the header.
             swr = File.AppendText(FileName)
@@ -499,7 +499,7 @@ Public Class CL11View
                 textdata = textdata & vbTab
 
                 'Temp
-                tempValue = IIf(_CP11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, (LineEntry.Temp - 32) / 1.8, LineEntry.Temp)
+                tempValue = IIf(_CL11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, (LineEntry.Temp - 32) / 1.8, LineEntry.Temp)
 
                 ' With Celsius selected, the raw reading is treated as Fahrenheit and converted:
                 ' 68 gives (68 - 32) / 1.8 = 20.00. Otherwise it passes through unchanged.
@@ -520,13 +520,13 @@ Public Class CL11View
                 textdata = textdata & vbTab
 
                 'Tex
-                tempCo2 = IIf(_CP11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, (LineEntry.Tex - 32) / 1.8, LineEntry.Tex)
+                tempTex = IIf(_CL11_Settings.Unit = IxlaVia.CL11.TempUnit.Celcius, (LineEntry.Tex - 32) / 1.8, LineEntry.Tex)
                 ' Same conversion as the first temperature, applied to Tex. The header writes the
                 ' same unit label for both columns.
-                If Single.IsNaN(tempCo2) Then
+                If Single.IsNaN(tempTex) Then
                     textdata = textdata & "--.-"
                 Else
-                    textdata = textdata & Format(tempCo2, "0.00")
+                    textdata = textdata & Format(tempTex, "0.00")
                 End If
 
                 swr.WriteLine(textdata)
@@ -535,8 +535,6 @@ Weitermachen2:
 
             swr.Flush()
             swr.Close()
-
-            Dim lFile As New FileInfo(FileName)
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)
             ' Closed here too, so a failed write does not keep the file locked.

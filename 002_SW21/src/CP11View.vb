@@ -63,7 +63,7 @@ Public Class CP11View
 
     End Sub
 
-    Private Sub CL11View_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub CP11View_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         If Not Me.DesignMode Then
             FillComPortsComboBox()
@@ -474,8 +474,6 @@ Public Class CP11View
             Next
             file.Flush()
             file.Close()
-
-            Dim fi = New IO.FileInfo(FileName)
 
         Catch ex As Exception
             Event_Logg(ex.Message, ex.StackTrace)

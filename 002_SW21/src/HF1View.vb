@@ -9,7 +9,7 @@ Public Class HF1View
 
     Private _HF1Device As HF1
 
-    Private Sub CL11View_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub HF1View_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not DesignMode Then
             Me.cbBacklight.Items.Add(LNG("$031On"))
             Me.cbBacklight.Items.Add(LNG("$032Off"))

@@ -2,7 +2,7 @@ Option Strict On
 Public Class INI
     ''' <summary>
     ''' Forwards to Main.ReadLanguageFile, which searches the language text loaded at startup by
-    ''' ReadLanguageFromResources.
+    ''' ReadLanguageFromFile.
     ''' </summary>
     Shared Function ReadLanguageFile(ByVal language As String, ByVal chapter As String, ByVal index As String) As String
         Return Main.ReadLanguageFile(chapter, index)

@@ -32,7 +32,7 @@ Public Class Main
     ''' <summary>
     ''' Open language file and read defined language 
     ''' </summary>
-    Public Shared Sub ReadLanguageFromResources()
+    Public Shared Sub ReadLanguageFromFile()
         ' The file name comes from the Language setting, e.g. "English" loads English.txt from the
         ' program folder.
         Dim LanguageFile As String = Application.StartupPath & "\" & My.Settings.Language & ".txt"

@@ -13,7 +13,7 @@ Public Class frmAzDevices
             ' If any start-up step fails, the error is logged and the program ends.
             AddHandler Application.ThreadException, AddressOf Main.ThreadExceptionHandler
             Call IniFile.ReadIniFile()
-            Call Main.ReadLanguageFromResources()
+            Call Main.ReadLanguageFromFile()
         Catch ex As Exception
             Call Event_Logg(ex.Message, ex.StackTrace)
             End
@@ -191,7 +191,7 @@ Public Class frmAzDevices
 
     Private Sub SelectLanguage_Click(ByVal sender As Object, ByVal e As EventArgs)
         My.Settings.Language = sender.Text
-        Call Main.ReadLanguageFromResources()
+        Call Main.ReadLanguageFromFile()
         ' Saved immediately, so the choice is kept even if the window is not closed normally.
         My.Settings.Save()
         Call InitLanguage(Me)
@@ -200,10 +200,10 @@ Public Class frmAzDevices
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
         Try
             ' Takes the first match only. If no manual is found, nothing happens.
-            Dim lang() As String = Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
-            If lang.Length > 0 Then
+            Dim Manuals() As String = Directory.GetFiles(Application.StartupPath + "\Manual", "IN-E-SW21V*.pdf")
+            If Manuals.Length > 0 Then
                 ' Mono starts no viewer for a document itself; on Linux the desktop's opener does.
-                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & lang(0).Replace("\", "/") & """") Else Process.Start(lang(0))
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & Manuals(0).Replace("\", "/") & """") Else Process.Start(Manuals(0))
             End If
 
         Catch ex As Exception

@@ -28,9 +28,9 @@ Public Class CL11
                 ' back to the base time.
                 If data(0) < &H80 Then
                     Dim isec As Integer = CInt(data(0) * 65536 * 256 + data(1) * 65536 + data(2) * 256 + data(3))
-                    Return New DateTime(630822816000000000L).AddSeconds(isec)
+                    Return #1/1/2000#.AddSeconds(isec)
                 Else
-                    Return New DateTime(630822816000000000L)
+                    Return #1/1/2000#
                 End If
             End Get
         End Property
@@ -97,7 +97,7 @@ Public Class CL11
         Public ReadOnly Property StartTime() As DateTime
             Get
                 Dim si As Int32 = CType(data(1) * 65536 * 256 + data(2) * 65536 + data(3) * 256 + data(4), Int32)
-                Return New DateTime(630822816000000000L).AddSeconds(si)
+                Return #1/1/2000#.AddSeconds(si)
             End Get
         End Property
 
@@ -162,11 +162,11 @@ Public Class CL11
         Dim ret As String = ""
         Dim command(0 To 1) As Byte
         Dim resp() As Byte
-        Dim length As Integer
+        Dim lrc As Integer
 
         command(0) = &H69       'i
-        length = CalcLrc(command, 1)
-        command(1) = CType(length, Byte)
+        lrc = CalcLrc(command, 1)
+        command(1) = CType(lrc, Byte)
 
         ' Reply is the echoed command, 10 characters and the LRC; zero bytes are dropped.
         resp = Tranceive(command, 12)
@@ -192,8 +192,8 @@ Public Class CL11
         For i As Integer = 1 To 10
             command(i) = CType(Asc(serial(i - 1)), Byte)
         Next
-        Dim length As Integer = CalcLrc(command, 11)
-        command(11) = CType(length, Byte)
+        Dim lrc As Integer = CalcLrc(command, 11)
+        command(11) = CType(lrc, Byte)
 
         ' Returns the echoed identifier untrimmed, or an empty string on failure.
         Dim resp() As Byte = Tranceive(command, 12)
@@ -211,11 +211,11 @@ Public Class CL11
     Public Function ReadVersion() As String
         Dim ret As String = ""
         Dim command(0 To 1) As Byte
-        Dim length As Integer
+        Dim lrc As Integer
 
         command(0) = &H76       'v
-        length = CalcLrc(command, 1)
-        command(1) = CType(length, Byte)
+        lrc = CalcLrc(command, 1)
+        command(1) = CType(lrc, Byte)
 
         Dim resp() As Byte = Tranceive(command, 12)
         If (resp IsNot Nothing) AndAlso (resp.Length > 0) AndAlso (resp(0) = command(0)) Then
@@ -233,36 +233,36 @@ Public Class CL11
     ''' Returns the base time when there is no valid reply.
     ''' </summary>
     Public Function ReadClock() As DateTime
-        Dim ret As New DateTime(630822816000000000L)
+        Dim ret As DateTime = #1/1/2000#
         Dim command(0 To 1) As Byte
         Try
-            Dim length As Integer
+            Dim lrc As Integer
 
             command(0) = &H63       'c
-            length = CalcLrc(command, 1)
-            command(1) = CType(length, Byte)
+            lrc = CalcLrc(command, 1)
+            command(1) = CType(lrc, Byte)
 
             Dim resp() As Byte = Tranceive(command, 6)
             If (resp IsNot Nothing) AndAlso (resp.Length > 0) AndAlso (resp(0) = command(0)) Then
                 ' Big-endian seconds; a first byte of &H80 or more overflows and is caught below.
                 Dim isec As Integer = CInt(resp(1) * 65536 * 256 + resp(2) * 65536 + resp(3) * 256 + resp(4))
-                ret = New DateTime(630822816000000000L).AddSeconds(isec)
+                ret = #1/1/2000#.AddSeconds(isec)
             End If
         Catch ex As OverflowException
-            ret = New DateTime(630822816000000000L)
+            ret = #1/1/2000#
         End Try
         Return ret
     End Function
 
     Public Function WriteClock(ByVal clock As DateTime) As DateTime
-        Dim ret As New DateTime(630822816000000000L)
+        Dim ret As DateTime = #1/1/2000#
         Dim command(0 To 5) As Byte
-        Dim length As Integer
+        Dim lrc As Integer
         Dim iSeconds As Integer
         Try
             ' A clock more than about 68 years from the base overflows CInt and the base time is
             ' returned. Example: base plus 90 seconds sends &H00 &H00 &H00 &H5A.
-            iSeconds = CInt(DateDiff(DateInterval.Second, New DateTime(630822816000000000L), clock))
+            iSeconds = CInt(DateDiff(DateInterval.Second, #1/1/2000#, clock))
 
             Dim der() As Byte = BitConverter.GetBytes(iSeconds)
 
@@ -271,17 +271,17 @@ Public Class CL11
             command(2) = der(2)
             command(3) = der(1)
             command(4) = der(0)
-            length = CalcLrc(command, 5)
-            command(5) = CType(length, Byte)
+            lrc = CalcLrc(command, 5)
+            command(5) = CType(lrc, Byte)
 
             ' Returns the clock the device echoes back, not the value passed in.
             Dim resp() As Byte = Tranceive(command, 6)
             If (resp IsNot Nothing) AndAlso (resp.Length > 0) AndAlso (resp(0) = command(0)) Then
                 Dim isec As Integer = CInt(resp(1) * 65536 * 256 + resp(2) * 65536 + resp(3) * 256 + resp(4))
-                ret = New DateTime(630822816000000000L).AddSeconds(isec)
+                ret = #1/1/2000#.AddSeconds(isec)
             End If
         Catch ex As OverflowException
-            ret = New DateTime(630822816000000000L)
+            ret = #1/1/2000#
         End Try
         Return ret
     End Function
@@ -306,8 +306,8 @@ Public Class CL11
     Public Function ReadLoggSettings() As LoggSettings
         Dim command(0 To 1) As Byte
         command(0) = &H73       's
-        Dim length As Integer = CalcLrc(command, 1)
-        command(1) = CType(length, Byte)
+        Dim lrc As Integer = CalcLrc(command, 1)
+        command(1) = CType(lrc, Byte)
 
         Dim ret As LoggSettings
         ' Returns Nothing when the reply is missing or invalid, so callers must check before use.
@@ -332,8 +332,8 @@ Public Class CL11
             command(2) = der(0)
             command(3) = CType(unit, Byte)
             command(4) = CType(mode, Byte)
-            Dim length As Integer = CalcLrc(command, 5)
-            command(5) = CType(length, Byte)
+            Dim lrc As Integer = CalcLrc(command, 5)
+            command(5) = CType(lrc, Byte)
 
             Dim resp() As Byte = Tranceive(command, 6)
             If (resp IsNot Nothing) AndAlso (resp.Length > 0) AndAlso (resp(0) = INT_COMMAND) Then
@@ -351,7 +351,6 @@ Public Class CL11
     ''' Returns an empty list when the download fails.
     ''' </summary>
     Public Function ReadLoggData(ByVal count As Integer) As List(Of LoggEntry)
-        Dim ret As List(Of LoggEntry)
         Dim data() As Byte = DownloadData()
 
         Dim entries As New List(Of LoggEntry)
@@ -370,8 +369,7 @@ Public Class CL11
             RaiseEvent DownloadProgress(Me, New DownloadEventArgs(entries.Count, entries))
         End If
 
-        ret = entries
-        Return ret
+        Return entries
     End Function
 
     ''' <summary>
@@ -392,13 +390,13 @@ Public Class CL11
         Dim data As New List(Of Byte)
 
         Try
-            Dim length As Integer
+            Dim lrc As Integer
             Dim dataRead As Integer
             Dim packagesRead As Integer
             _AbortDownload = False
             command(0) = &H64       'd
-            length = CalcLrc(command, 1)
-            command(1) = CType(length, Byte)
+            lrc = CalcLrc(command, 1)
+            command(1) = CType(lrc, Byte)
 
             handle = Communication.Open(Communication.ePortType.COM, CStr(Comport), 0)
             If handle > 0 Then

@@ -208,17 +208,17 @@ Public Class HF1
     End Sub
 
     Public Function ReadMeasureData() As HF1MeasureData
-        Dim guid As Integer = Communication.Open(Communication.ePortType.COM, Comport, 0)
+        Dim handle As Integer = Communication.Open(Communication.ePortType.COM, Comport, 0)
         Dim ret As HF1MeasureData = Nothing
-        If guid > 0 Then
-            Communication.Config(guid, _Baudrate & ",n,8,1")
-            Dim buff() As Byte = ReadMeasureData(guid, 7)
+        If handle > 0 Then
+            Communication.Config(handle, _Baudrate & ",n,8,1")
+            Dim buff() As Byte = ReadMeasureData(handle, 7)
             If buff IsNot Nothing Then
                 ret = New HF1MeasureData(buff)
             End If
         End If
         ' Runs even when Open failed; Close ignores handles that match no driver.
-        Communication.Close(guid)
+        Communication.Close(handle)
         Return ret
     End Function
 
