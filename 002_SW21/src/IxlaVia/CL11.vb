@@ -110,7 +110,7 @@ Public Class CL11
 
         Public ReadOnly Property RecordCount() As Integer
             Get
-                Return CType(data(7) * 256 + data(8), Integer)
+                Return data(7) * 256 + data(8)
             End Get
         End Property
 
@@ -174,7 +174,7 @@ Public Class CL11
             ret = ""
             For i As Integer = 1 To 10
                 If (resp(i) > 0) Then
-                    ret &= Chr(CInt(resp(i)))
+                    ret &= Chr(resp(i))
                 End If
             Next
         End If
@@ -201,7 +201,7 @@ Public Class CL11
             ret = ""
             For i As Integer = 1 To 10
                 If (resp(i) > 0) Then
-                    ret &= Chr(CInt(resp(i)))
+                    ret &= Chr(resp(i))
                 End If
             Next
         End If
@@ -222,7 +222,7 @@ Public Class CL11
             ret = ""
             For i As Integer = 1 To 10
                 If (resp(i) > 0) Then
-                    ret &= Chr(CInt(resp(i)))
+                    ret &= Chr(resp(i))
                 End If
             Next
         End If
